@@ -1,0 +1,8 @@
+Imports tefgp
+Imports tefgp.PP.C33
+Public Module Inicia
+    ''' <summary>
+    ''' Single settings instance, shared by the forwarding threads.
+    ''' </summary>
+    Public Configuracoes As New C_Configuracoes
+End Module
