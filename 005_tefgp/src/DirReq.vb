@@ -5,7 +5,7 @@ Public Module DirReq
 
        ''' <summary>
        ''' The paths start with ".\". Here they resolve against the working directory, and in
-       ''' GravaArquivoIntPos001 they are appended to dirInfoRede.FullName, e.g.
+       ''' GravaArquivoIntPos001 they are joined to dirInfoRede.FullName with Path.Combine, e.g.
        ''' "C:\RENTETRO\.\Req\IntPos.001".
        ''' </summary>
        Public Const PathDirReq As String = ".\Req"
@@ -40,11 +40,11 @@ Public Module DirReq
 
            ' The text is written to a .tmp file and then moved, so anyone polling for IntPos.001
            ' never sees a partial file. The Req subfolder must already exist under dirInfoRede.
-           Dim file As FileInfo = New FileInfo(dirInfoRede.FullName & PathReq001Tmp)
+           Dim file As FileInfo = New FileInfo(Path.Combine(dirInfoRede.FullName, PathReq001Tmp))
            If file.Exists Then file.Delete()
 
 
-           Dim file_PathReq001 As FileInfo = New FileInfo(dirInfoRede.FullName & PathReq001)
+           Dim file_PathReq001 As FileInfo = New FileInfo(Path.Combine(dirInfoRede.FullName, PathReq001))
            If file_PathReq001.Exists Then
                ' Any old IntPos.001 is removed first because File.Move throws when the
                ' destination exists.
@@ -59,7 +59,7 @@ Public Module DirReq
            stream.Write(bufferByte, 0, bufferByte.Length)
            stream.Close()
 
-           System.IO.File.Move(dirInfoRede.FullName & PathReq001Tmp, dirInfoRede.FullName & PathReq001)
+           System.IO.File.Move(Path.Combine(dirInfoRede.FullName, PathReq001Tmp), Path.Combine(dirInfoRede.FullName, PathReq001))
            Return True
        End Function
 

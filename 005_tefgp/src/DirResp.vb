@@ -67,13 +67,13 @@ Public Module DirResp
        End Function
 
        Public Function DeletaIntPos001(ByVal dirInfoRede As DirectoryInfo) As Boolean
-           Dim PathReq001 = dirInfoRede.FullName & Path001
+           Dim PathReq001 = Path.Combine(dirInfoRede.FullName, Path001)
            Return DeletaArquivo(dirInfoRede, PathReq001)
        End Function
 
 
        Public Function DeletaIntPosSts(ByVal dirInfoRede As DirectoryInfo) As Boolean
-           Dim PathReq001 = dirInfoRede.FullName & PathSts
+           Dim PathReq001 = Path.Combine(dirInfoRede.FullName, PathSts)
            Return DeletaArquivo(dirInfoRede, PathReq001)
        End Function
 
@@ -94,9 +94,9 @@ Public Module DirResp
        ''' Espera um arquivo em um determinado diretório. Retorna vazio caso não exista, com TimeOut lançado.
        ''' </summary>
        Public Function EsperaArquivo(ByVal dirInfoRede As DirectoryInfo, ByVal timeOut As Short, ByVal pathFile As String) As String
-           ' pathFile begins with ".\" and is appended to the folder, e.g.
+           ' pathFile begins with ".\" and is joined to the folder with Path.Combine, e.g.
            ' "C:\RENTETRO\.\Resp\IntPos.Sts".
-           Dim PathFileAEsperar = dirInfoRede.FullName & pathFile
+           Dim PathFileAEsperar = Path.Combine(dirInfoRede.FullName, pathFile)
 
            ' Polls every 200 ms until the deadline. Since timeOut is a Short, the longest wait is
            ' 32767 seconds.

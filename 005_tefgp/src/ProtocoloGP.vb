@@ -9,6 +9,7 @@ Partial Public Class ProtocoloGP
     Public Enum tipoConsistencia As Integer
         ArquivoReq = 0
         ArquivoResp = 1
+        Nenhum = 2      ' sem consistencia da tabela
     End Enum
 
     ''' <summary>
@@ -27,6 +28,7 @@ Partial Public Class ProtocoloGP
         CNC         ' Cancelamento de CRT
         CNF         ' Write a confirmation
         NCN         ' Write a não confirmation
+        EXT         ' Encerra o programa da rede
     End Enum
 
     Public Enum TipoTransacao As Integer
@@ -39,7 +41,8 @@ Partial Public Class ProtocoloGP
     End Enum
 
     ''' <summary>
-    ''' NrErro carries the parse codes: 1 to 7 from LoadFromText and 20 to 24 from AddLinha.
+    ''' NrErro carries the parse codes: 1 to 7 from LoadFromText, 20 to 24 from AddLinha, and 30
+    ''' (command not accepted) and 31 (field not in the table) from ConsisteCampos.
     ''' </summary>
     Public Class ProtocoloGpException
         Inherits ApplicationException
@@ -189,6 +192,8 @@ Partial Public Class ProtocoloGP
                     Return Comandos.CNF
                 Case "NCN"
                     Return Comandos.NCN
+                Case "EXT"
+                    Return Comandos.EXT
             End Select
             Return Comandos.nada
         End Get
@@ -560,7 +565,7 @@ Partial Public Class ProtocoloGP
 
 #Region "Accessor data in text format"
     ' Le ou grava os campos do objeto em formato texto, consistindo-os
-    Public Property Text(ByVal tipoConsistencia As tipoConsistencia) As String
+    Public Property Text(Optional ByVal tipoConsistencia As tipoConsistencia = tipoConsistencia.ArquivoReq) As String
         Get
             ' Reading runs the same table check and may throw.
             Return RetornaCampos(tipoConsistencia)
@@ -668,11 +673,27 @@ Partial Public Class ProtocoloGP
     ' Consiste os campos na classe, verificando se possui todos
     ' conforme a lista dos campos aceitos (req/resp)
     Public Sub ConsisteCampos(ByVal tipoConsistencia As tipoConsistencia)
+        If tipoConsistencia = tipoConsistencia.Nenhum Then Return
         If tipoConsistencia = tipoConsistencia.ArquivoReq Then
             ConsisteCampos(CamposAceitosReq)
         Else
             ConsisteCampos(CamposAceitosResp)
         End If
+    End Sub
+
+    ' O comando deve constar em ComandosAceitos, e cada campo preenchido deve constar na tabela
+    Private Sub ConsisteCampos(ByVal camposAceitos As String())
+        Dim Comando As String = FCampos(0)
+        If Array.IndexOf(ComandosAceitos, Comando) < 0 Then
+            Throw New ProtocoloGpException(30, "Erro, comando não aceito: '" & Comando & "'")
+        End If
+
+        For I As Integer = FCampos.GetLowerBound(0) To FCampos.GetUpperBound(0)
+            If FCampos(I) Is Nothing Then Continue For
+            If RetornaObrigatoriedadeDoCampo(I, Comando, camposAceitos) < 0 Then
+                Throw New ProtocoloGpException(31, "Erro, campo " + I.ToString + " não consta no layout")
+            End If
+        Next
     End Sub
 
     ' Retorna no array de campos, a partir de um campo numrico, seu indice
