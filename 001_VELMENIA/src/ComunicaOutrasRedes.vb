@@ -99,7 +99,7 @@ Module ComunicaOutrasRedes
         ' Set before Text() so the request carries the network title. Perna3 finds the network
         ' again by this name.
         prot.NomeRede = Configuracoes.RedeTitulo(nrRede)
-        Dim sEnviar As String = prot.Text(tefgp.ProtocoloGP.tipoConsistencia.soCamposTamanhoMinimoEna)
+        Dim sEnviar As String = prot.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum)
 
         ' The file is written before the program starts, so it is present when the program
         ' launches.
@@ -107,8 +107,8 @@ Module ComunicaOutrasRedes
         IniciaRedeOuGP(nrRede, aux)
         Dim esperarIntPos001 As Boolean = True
 
-        If (prot.ComandoAExecutar = tefgp.ProtocoloGP.Comandos.Vendas) _
-        Or (prot.ComandoAExecutar = tefgp.ProtocoloGP.Comandos.Cancelamentos) Then
+        If (prot.ComandoAExecutar = tefgp.ProtocoloGP.Comandos.CRT) _
+        Or (prot.ComandoAExecutar = tefgp.ProtocoloGP.Comandos.CNC) Then
             esperarIntPos001 = True
         End If
 
@@ -117,7 +117,7 @@ Module ComunicaOutrasRedes
             ' On an empty reply, a generated error is returned so the terminal still gets an
             ' answer.
             If nmArqEsperado = "" Then
-                nmArqEsperado = prot.GeraRetornoErro(tefgp.DirComum.Erros.PrimeiroPagamentoNaoEncontrado)
+                nmArqEsperado = prot.GeraRetornoErro(tefgp.DirComum.Erros.TimeOutRede)
             End If
             If Configuracoes.FullTrace Then Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Retornando Perna2 para PDV:" & nmArqEsperado.Replace(vbCrLf, "."))
             tefgp.DirResp.RetornaArquivoIntPos001(nmArqEsperado)

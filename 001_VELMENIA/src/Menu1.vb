@@ -233,10 +233,10 @@ Public Class Menu1
         DirResp.RetornaArquivoIntPosSts(prot.GeraRetornoSendoExecutado())
 
         Select Case prot.ComandoAExecutar
-            Case ProtocoloGP.Comandos.Desconhecido
+            Case ProtocoloGP.Comandos.nada
                 'Não faz nada
                 Exit Select
-            Case ProtocoloGP.Comandos.Sitef_Adm, ProtocoloGP.Comandos.Redecard_Credito, ProtocoloGP.Comandos.Redecard_Debito
+            Case ProtocoloGP.Comandos.ADM, ProtocoloGP.Comandos.CRT, ProtocoloGP.Comandos.CNC
                 ' Only one transaction can be pending at a time. If another is pending, an error
                 ' reply is already written and nothing else happens.
                 If Not IniciaEscolhaDaRede(linhas, prot) Then Exit Sub
@@ -254,10 +254,10 @@ Public Class Menu1
                     End If
                 End If
             ' These commands bypass the pending-transaction lock.
-            Case ProtocoloGP.Comandos.Outra_Rede_Credito, ProtocoloGP.Comandos.Outra_Rede_Debito
+            Case ProtocoloGP.Comandos.CNF, ProtocoloGP.Comandos.NCN
                 ComunicaOutrasRedes.EnviaERetornaPerna3(linhas, prot)
             Case Else
-                DirResp.GeraRetornoErro(DirComum.Erros.RedeszDesconhecidas)
+                DirResp.GeraRetornoErro(DirComum.Erros.RedeInvalida)
         End Select
 
 
@@ -266,7 +266,7 @@ Public Class Menu1
     Friend Function IniciaEscolhaDaRede(ByVal linhas As String, ByVal prot As ProtocoloGP) As Boolean
         If EmProcessamento_Linhas <> "" Then
             System.Diagnostics.Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Erro, ja existe algum processamento sendo executado, arquivo .\Req\IntPos.001 ignorado")
-            DirResp.RetornaArquivoIntPos001(prot.GeraRetornoErro(DirComum.Erros.ExisteTransacaoEmProcessamento))
+            DirResp.RetornaArquivoIntPos001(prot.GeraRetornoErro(DirComum.Erros.JaExisteOutraTransacaoSendoProcessada))
             Return False
         End If
 
