@@ -1,23 +1,36 @@
 #!/usr/bin/env bash
 # Builds everything, lays out the run folder and starts one program:
-#   bash start.sh gpu | lanvobex | simulador
+#   bash start.sh simulador | gpu | lanvobex | autorizador
 # run/            GPU.EXE, GPU.ini and the simulator
-# run/LanvoBex/   the network folder named by GPU.ini: LanvoBex.exe and its Req folder
+# run/LanvoBex/   the network folder named by GPU.ini: LanvoBex.exe, LanvoBex.ini, Req/ and the
+#                 PIN pad stand-in libppsetis.so (card and PIN from run/LanvoBex/pinpad.txt)
+# The authorizer stand-in (stubs/autorizador) is started on 127.0.0.1:7001 unless already there.
 set -euo pipefail
 cd "$(dirname "$0")"
 pkgs="mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-system-web4.0-cil
-  libmono-system-data4.0-cil xvfb xauth"
+  libmono-system-data4.0-cil xvfb xauth gcc libc6-dev"
 if ! dpkg -s $pkgs >/dev/null 2>&1; then
   apt-get update
   DEBIAN_FRONTEND=noninteractive apt-get install -y $pkgs
 fi
 dotnet build PDV.sln -c Release >/dev/null
 mkdir -p run/LanvoBex/Req
-cp -r 001_VELMENIA/src/bin/Release/. run/
+cp -n 001_VELMENIA/src/bin/Release/GPU.ini run/
+cp -n 004_LanvoBex/src/bin/Release/LanvoBex.ini run/LanvoBex/
+cp -r $(ls -d 001_VELMENIA/src/bin/Release/* 003_RENTETROSimuladorPDV/src/bin/Release/* 2>/dev/null | grep -v '\.ini$') run/
+cp -r $(ls -d 004_LanvoBex/src/bin/Release/* | grep -v '\.ini$') run/LanvoBex/
+gcc -shared -fPIC -o run/LanvoBex/libppsetis.so stubs/ppsetis/ppsetis.c
 export MONO_IOMAP=all MONO_MANAGED_WATCHER=1
+if [ "${1:-}" != autorizador ] && ! (echo >/dev/tcp/127.0.0.1/7001) 2>/dev/null; then
+  mono stubs/autorizador/bin/Release/Autorizador.exe &
+  trap 'kill $! 2>/dev/null' EXIT
+fi
 x=()
 [ -n "${DISPLAY:-}" ] || x=(xvfb-run -a -s "-screen 0 1024x768x24")
 case "${1:-}" in
-  gpu) cd run && exec "${x[@]}" mono GPU.EXE ;;
-  *) echo "usage: bash start.sh gpu | lanvobex | simulador"; exit 2 ;;
+  simulador) cd run && "${x[@]}" mono RENTETROSimuladorPDV.exe ;;
+  gpu) cd run && "${x[@]}" mono GPU.EXE ;;
+  lanvobex) cd run/LanvoBex && "${x[@]}" mono LanvoBex.exe ;;
+  autorizador) exec mono stubs/autorizador/bin/Release/Autorizador.exe ;;
+  *) echo "usage: bash start.sh simulador | gpu | lanvobex | autorizador"; exit 2 ;;
 esac

@@ -202,7 +202,7 @@ Public Class TefgpTests
         Assert.Equal("TEFSERVER PDV=4,Variaveis=""73,1,77,1234,Login,3,a 'b' (c)""",
                      AutorizadorMP.MontaStringCancelamentoMP(4, 1, 77, 12.34D, "Log,in", 3, "a ""b"" <c>"))
         Dim nr As Integer, valor As Decimal, dep As Integer
-        AutorizadorMP.GetStringFinalizacaoMP("77" & AutorizadorMP.MontaStringFinalizacaoMP(12.5D, 2), nr, valor, dep)
+        AutorizadorMP.GetStringFinalizacaoMP("77," & AutorizadorMP.MontaStringFinalizacaoMP(12.5D, 2), nr, valor, dep)
         Assert.Equal(77, nr)
         Assert.Equal(12.5D, valor)
         Assert.Equal(2, dep)

@@ -117,7 +117,7 @@ Public Class Form1
         End If
 
         Dim prot As New ProtocoloGP()
-        prot.Text(ProtocoloGP.tipoConsistencia.conNenhuma) = result
+        prot.Text(ProtocoloGP.tipoConsistencia.Nenhum) = result
 
         If prot.MensagemAoOperador <> "" Then
             MsgBox(prot.MensagemAoOperador, MsgBoxStyle.Information, "Mensagem Ao Operador")
@@ -163,13 +163,13 @@ Public Class Form1
 
         Dim perna3 As New ProtocoloGP
 
-        perna3.Text(ProtocoloGP.tipoConsistencia.conNenhuma) = UltimaAutorizacao
+        perna3.Text(ProtocoloGP.tipoConsistencia.Nenhum) = UltimaAutorizacao
         ' The confirmation request is built from the fields of the last authorisation reply.
         perna3 = perna3.Fabrica_GeraPerna3(confirmar) ' Os parametro do GPU são meros reflexos do último
 
         Dim geraPerna3 As String
         Dim geraRetornoPerna3 As String
-        geraPerna3 = perna3.Text(ProtocoloGP.tipoConsistencia.conNenhuma)
+        geraPerna3 = perna3.Text(ProtocoloGP.tipoConsistencia.Nenhum)
         geraRetornoPerna3 = perna3.GeraRetornoSendoExecutado
 
         If EnviaParaGPU(geraPerna3, geraRetornoPerna3) Then

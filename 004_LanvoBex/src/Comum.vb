@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports tefgp
 Imports tefgp.ProtocoloGP
 
+Namespace My
 Public Module Comum
     Dim TraceIniciado As Boolean = False
 
@@ -45,7 +46,7 @@ Public Module Comum
         Catch ex As ProtocoloGP.ProtocoloGpException
             Trace.WriteLine("Erro 30 de Formato IntPos001 as " & Now.ToString("dd/MM/yyyy HH:mm:ss") & ": " & ex.NrErro.ToString() & "->" & ex.Message())
             MsgBox("RENTETRO: Erro no arquivo recebido, verifique Log, arquivo ignorado")
-            Application.Exit()
+            System.Windows.Forms.Application.Exit()
             FormMenu.EncerrarAoIniciar = True
             Return FormMenu
         End Try
@@ -55,7 +56,7 @@ Public Module Comum
         tefgp.DirResp.RetornaArquivoIntPosSts(ProtGp.GeraRetornoSendoExecutado)
         Select Case ProtGp.ComandoAExecutar
             Case Comandos.EXT
-                Application.Exit()
+                System.Windows.Forms.Application.Exit()
 
             Case Comandos.ADM
                 IntPos001ARetornar = ProtGp.GeraRetornoAdm(0)
@@ -64,7 +65,7 @@ Public Module Comum
             Case Comandos.CRT
                 ' The timeout error is set in advance, so shutdown returns it unless the purchase
                 ' screen replaces it.
-                IntPos001ARetornar = ProtGp.GeraRetornoErro(DirComum.Erros.TimeOut)
+                IntPos001ARetornar = ProtGp.GeraRetornoErro(DirComum.Erros.TimeOutRede)
                 Select Case Configuracoes.CodigoOpcao1 'tratamento comum a todas as vendas
                     Case 350
                         Return FormComprasComReceita
@@ -73,7 +74,7 @@ Public Module Comum
                 End Select
 
             Case Comandos.CNC
-                IntPos001ARetornar = ProtGp.GeraRetornoErro(DirComum.Erros.TimeOut)
+                IntPos001ARetornar = ProtGp.GeraRetornoErro(DirComum.Erros.TimeOutRede)
                 Return FormCancelamento
 
             Case Comandos.CNF
@@ -96,7 +97,7 @@ Public Module Comum
                 FormMenu.EncerrarAoIniciar = True
             Case Else
                 Trace.WriteLine("RENTETRO: Erro, comando recebido inválido, arquivo ignorado")
-                Application.Exit()
+                System.Windows.Forms.Application.Exit()
         End Select
         ' EXT, CNF, NCN and unknown commands end up here.
         Return FormMenu
@@ -113,3 +114,4 @@ Public Module Comum
 
 
 End Module
+End Namespace

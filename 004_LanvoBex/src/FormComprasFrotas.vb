@@ -28,7 +28,7 @@ Public Class FormComprasFrotas
             Me.ButtonMenuPrincipal.Text = "&9 - Cancelar"
             ' aqui devemos pegar o total do Req Gerado.
             Dim P As New tefgp.ProtocoloGP
-            P.Text(tefgp.ProtocoloGP.tipoConsistencia.SemConsistenciaMAUA) = My.Comum.LinhasReq
+            P.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum) = My.Comum.LinhasReq
             Me.LabelValorTotal.Text = "Valor Total = " & P.ValorTotal.ToString("C")
         Else
             Me.LabelValorTotal.Text = ""
@@ -171,7 +171,7 @@ Public Class FormComprasFrotas
         ' se Veio REQ Multiplo, faz a checagem do valor total da CA contra o valor total dos produtos
         If My.Comum.LinhasReq <> "" Then
             Dim P As New tefgp.ProtocoloGP
-            P.Text(tefgp.ProtocoloGP.tipoConsistencia.SemConsistenciaMAUA) = My.Comum.LinhasReq
+            P.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum) = My.Comum.LinhasReq
             ' The products must add up exactly to the REQ total. For example, 100.00 against 99.99
             ' blocks the send.
             If (P Is Nothing) = False AndAlso P.ValorTotal <> VendaProdutoTotal Then

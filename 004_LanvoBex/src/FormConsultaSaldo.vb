@@ -20,7 +20,7 @@ Public Class FormConsultaSaldo
         If (My.Comum.IntPos001ARetornar <> "") Then
             ButtonMenuPrincipal.Text = "&9 - Cancelar"
             Dim P001 As New tefgp.ProtocoloGP
-            P001.Text(tefgp.ProtocoloGP.tipoConsistencia.normal) = My.Comum.LinhasReq
+            P001.Text(tefgp.ProtocoloGP.tipoConsistencia.ArquivoReq) = My.Comum.LinhasReq
         End If
 
         TextDig.Text = ""

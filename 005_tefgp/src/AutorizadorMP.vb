@@ -24,11 +24,11 @@ Public Module AutorizadorMP
     End Function
 
     ''' <summary>
-    ''' Gives a leading-comma fragment, e.g. 12.5 and 2 -&gt; ",12.50,2". It lacks only the
-    ''' first of the three fields GetStringFinalizacaoMP reads.
+    ''' Gives two fields, e.g. 12.5 and 2 -&gt; "12.50,2". With the authorization number in
+    ''' front, they form the three fields GetStringFinalizacaoMP reads.
     ''' </summary>
     Public Function MontaStringFinalizacaoMP(ByVal Valor As Decimal, ByVal Dependente As Integer) As String
-        Return "," & Valor.ToString("0.00").Replace(",", ".") & "," & Dependente.ToString
+        Return Valor.ToString("0.00").Replace(",", ".") & "," & Dependente.ToString
     End Function
 
     Public Sub GetStringFinalizacaoMP(ByVal Campo27 As String, ByRef nrAutorizacao As Integer, ByRef valor As Decimal, ByRef dependente As Integer)

@@ -17,7 +17,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerHiddenAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.LanvoBex.Comum.VerificaArquivoEntrada
+            Me.MainForm = Global.LanvoBex.My.Comum.VerificaArquivoEntrada
         End Sub
     End Class
 End Namespace

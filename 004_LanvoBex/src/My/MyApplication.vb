@@ -13,15 +13,15 @@ Partial Friend Class MyApplication
         f2 = New System.IO.FileInfo("Log/LanvoBex.Log")
         If f2.Exists Then f2.MoveTo("Log/LanvoBex_Old.Log")
         ' The listener is opened after the rename, so it never holds the file being moved.
-        LanvoBex.Comum.IniciaTrace()
+        My.Comum.IniciaTrace()
         Trace.WriteLine("Iniciando " & Now.ToString("dd/MM/yyyy HH:mm:ss"))
     End Sub
     
     Private Sub MyApplication_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shutdown
 
         ' An empty string means no command set a reply, so no reply file is written.
-        If LanvoBex.Comum.IntPos001ARetornar <> "" Then
-            tefgp.DirResp.RetornaArquivoIntPos001(LanvoBex.Comum.IntPos001ARetornar)
+        If My.Comum.IntPos001ARetornar <> "" Then
+            tefgp.DirResp.RetornaArquivoIntPos001(My.Comum.IntPos001ARetornar)
         End If
     End Sub
 
