@@ -15,10 +15,14 @@ if ! dpkg -s $pkgs >/dev/null 2>&1; then
 fi
 dotnet build PDV.sln -c Release >/dev/null
 mkdir -p run/LanvoBex/Req
-cp -n 001_VELMENIA/src/bin/Release/GPU.ini run/
-cp -n 004_LanvoBex/src/bin/Release/LanvoBex.ini run/LanvoBex/
-cp -r $(ls -d 001_VELMENIA/src/bin/Release/* 003_RENTETROSimuladorPDV/src/bin/Release/* 2>/dev/null | grep -v '\.ini$') run/
-cp -r $(ls -d 004_LanvoBex/src/bin/Release/* | grep -v '\.ini$') run/LanvoBex/
+copia() { # bin folder, destination: the .ini files are not overwritten, they keep their settings
+  for f in "$1"/*; do
+    case "$f" in *.ini) cp -n "$f" "$2/" ;; *) cp -r "$f" "$2/" ;; esac
+  done
+}
+copia 001_VELMENIA/src/bin/Release run
+copia 003_RENTETROSimuladorPDV/src/bin/Release run
+copia 004_LanvoBex/src/bin/Release run/LanvoBex
 gcc -shared -fPIC -o run/LanvoBex/libppsetis.so stubs/ppsetis/ppsetis.c
 export MONO_IOMAP=all MONO_MANAGED_WATCHER=1
 if [ "${1:-}" != autorizador ] && ! (echo >/dev/tcp/127.0.0.1/7001) 2>/dev/null; then
