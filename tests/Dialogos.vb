@@ -1,0 +1,33 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the modal dialogs (message boxes included) that the code under test opens: a
+''' WinForms timer, which also ticks inside a dialog's own loop, hands each one to the answer
+''' (by default it is closed) and keeps its text in Vistos.
+''' </summary>
+Public Class Dialogos
+    Implements IDisposable
+
+    Private WithEvents Relogio As New Timer With {.Interval = 100}
+    Private ReadOnly Resposta As Action(Of Form)
+    Public ReadOnly Vistos As New List(Of String)
+
+    Public Sub New(Optional ByVal resposta As Action(Of Form) = Nothing)
+        Me.Resposta = resposta
+        Relogio.Start()
+    End Sub
+
+    Private Sub Relogio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Relogio.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Modal OrElse Not f.Visible Then Continue For
+            Dim campo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Vistos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
+            If Resposta Is Nothing OrElse campo IsNot Nothing Then f.Close() Else Resposta(f)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Relogio.Stop()
+        Relogio.Dispose()
+    End Sub
+End Class
