@@ -11,6 +11,7 @@ Public Class Dialogos
     Private WithEvents Relogio As New Timer With {.Interval = 100}
     Private ReadOnly Resposta As Action(Of Form)
     Public ReadOnly Vistos As New List(Of String)
+    Public ReadOnly Titulos As New List(Of String)
 
     Public Sub New(Optional ByVal resposta As Action(Of Form) = Nothing)
         Me.Resposta = resposta
@@ -22,7 +23,14 @@ Public Class Dialogos
             If Not f.Modal OrElse Not f.Visible Then Continue For
             Dim campo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Vistos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
-            If Resposta Is Nothing OrElse campo IsNot Nothing Then f.Close() Else Resposta(f)
+            Titulos.Add(f.Text)
+            If Resposta IsNot Nothing AndAlso campo Is Nothing Then
+                Resposta(f)
+            ElseIf f.InvokeRequired Then
+                f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+            Else
+                f.Close()
+            End If
         Next
     End Sub
 

@@ -86,8 +86,8 @@ Public Class GpuTests
             Recebe(menu, CRT)
             Controle(Of Button)(menu, "Button1").PerformClick()
             Assert.True(Espera(Function() Le("Resp/IntPos.001") <> ""))
-            Assert.Equal(CRTLanvoBex, Le("Resp/IntPos.001"))
             Assert.Equal(CRTLanvoBex, Le("LanvoBex/pedido.txt"))
+            Assert.Equal(CRTLanvoBex.Replace("999-999", "009-000 = 0" & vbCrLf & "030-000 = RESPOSTA DA REDE" & vbCrLf & "999-999"), Le("Resp/IntPos.001"))
         End Using
     End Sub
 
@@ -115,7 +115,9 @@ Public Class GpuTests
                 Assert.False(File.Exists("LanvoBex/Req/IntPos.001"))
 
                 Recebe(menu, cnf)
-                Assert.True(Espera(Function() Le("Resp/IntPos.Sts") = "STATUS REDE"))
+                File.Delete("Resp/IntPos.Sts")
+                Assert.True(Espera(Function() Le("Resp/IntPos.Sts") = "000-000 = CNF" & vbCrLf & "001-000 = 3" & vbCrLf & "999-999 = 0"))
+                Assert.True(Espera(Function() log.ToString.Contains("Retornando IntPosSts apos Perna3")))
                 Assert.Equal(cnf, Le("LanvoBex/pedido.txt"))
             Finally
                 Trace.Listeners.Remove(ouvinte)
