@@ -38,7 +38,7 @@ Public Class Zipar
         ' Size and CRC come from the whole buffer before PutNextEntry, so the buffer must hold the
         ' entry's complete content.
         entry.Size = buffer.Length
-        Dim crc As New Checksums.Crc32
+        Dim crc As New Checksum.Crc32
         crc.Reset()
         crc.Update(buffer)
         entry.Crc = crc.Value
@@ -56,7 +56,7 @@ Public Class Zipar
         Dim entry As New Zip.ZipEntry(fileName)
         entry.DateTime = DateTime.Now
         entry.Size = buffer.Length
-        Dim crc As New Checksums.Crc32
+        Dim crc As New Checksum.Crc32
         crc.Reset()
         crc.Update(buffer)
         entry.Crc = crc.Value
