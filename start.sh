@@ -30,7 +30,7 @@ if [ "${1:-}" != autorizador ] && ! (echo >/dev/tcp/127.0.0.1/7001) 2>/dev/null;
   trap 'kill $! 2>/dev/null' EXIT
 fi
 x=()
-[ -n "${DISPLAY:-}" ] || x=(xvfb-run -a -s "-screen 0 1024x768x24")
+[ -n "${DISPLAY:-}" ] || x=(xvfb-run -a -s "-screen 0 1024x768x24 -noreset")
 case "${1:-}" in
   simulador) cd run && "${x[@]}" mono RENTETROSimuladorPDV.exe ;;
   gpu) cd run && "${x[@]}" mono GPU.EXE ;;

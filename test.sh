@@ -13,7 +13,7 @@ gcc -shared -fPIC -o tests/bin/Release/libppsetis.so stubs/ppsetis/ppsetis.c
 export MONO_IOMAP=all MONO_MANAGED_WATCHER=1
 runner=$(find ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472 -name xunit.console.exe)
 run=(mono "$runner" tests/bin/Release/Tests.dll -noshadow "$@")
-[ -n "${DISPLAY:-}" ] || run=(xvfb-run -a "${run[@]}")
+[ -n "${DISPLAY:-}" ] || run=(xvfb-run -a -s "-screen 0 1024x768x24 -noreset" "${run[@]}")
 set +e
 "${run[@]}" | tee /tmp/pdv-tests.log
 rc=${PIPESTATUS[0]}
