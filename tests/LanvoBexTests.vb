@@ -264,6 +264,17 @@ Public Class LanvoBexTests
             Assert.Equal("Transação negada", Telas.FormResultadoComm.LabelTitulo.Text)
             Assert.Contains("009-000 = 1", LanvoBex.My.Comum.IntPos001ARetornar)
             Telas.FormResultadoComm.Hide()
+
+            Inicia.Configuracoes.CodigoOpcao1 = 350
+            Dim mp = FormResultadoComm.EnviaAoAutorizador(AutorizadorMP.MontaStringVendaMP(12, 4D, Personal, 1, False, 0, 350))
+            tela = CType(Pedido("CNC"), FormCancelamento)
+            tela.txtNrAutorizacao.Value = mp.Autorizacao
+            tela.txtValor.Value = 4D
+            tela.txtMotivo.Text = "desistiu"
+            tela.ButtonComm.PerformClick()
+            Assert.Equal("Transação aprovada", Telas.FormResultadoComm.LabelTitulo.Text)
+            Assert.Contains("COMPROVANTE DE CANCELAMENTO", LanvoBex.My.Comum.IntPos001ARetornar)
+            Telas.FormResultadoComm.Hide()
         End Using
     End Sub
 
@@ -309,6 +320,12 @@ Public Class LanvoBexTests
             consulta.TextDig.Text = "0000"
             consulta.ButtonConsultaSaldo.PerformClick()
             Assert.Equal("Cartao nao cadastrado", comm.TextResposta.Text)
+            comm.ButtonOK.PerformClick()
+
+            Inicia.Configuracoes.CodigoOpcao1 = 350
+            consulta.TextDig.Text = Personal
+            consulta.ButtonConsultaSaldo.PerformClick()
+            Assert.StartsWith("Saldo disponivel", comm.TextResposta.Text)
             comm.ButtonOK.PerformClick()
             consulta.ButtonMenuPrincipal.PerformClick()
             Assert.True(menu.Visible)

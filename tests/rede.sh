@@ -2,7 +2,9 @@
 # Network program stand-in for the GPU and simulator tests, copied as LanvoBex.exe into the network
 # folder: answers the request in Req with its status (its first two lines) and, a second later, the
 # request itself with status 0 (or 5 when the value is 999) and an operator message.
-# With a file named "mudo" in the folder it answers nothing.
+# With a file named "mudo" in the folder it answers nothing. Errors are not shown: the test may
+# already have removed the folder when the reply is written.
+exec 2>/dev/null
 [ -f mudo ] && exit 0
 mkdir -p Resp
 mv Req/IntPos.001 pedido.txt
