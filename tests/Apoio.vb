@@ -42,6 +42,12 @@ Public Module Apoio
         Return Process.Start(info)
     End Function
 
+    ''' <summary>Puts the network program stand-in rede.sh in ./LanvoBex as LanvoBex.exe.</summary>
+    Public Sub InstalaRede()
+        File.Copy(Path.Combine(PastaProgramas, "rede.sh"), "LanvoBex/LanvoBex.exe")
+        Process.Start("chmod", "+x LanvoBex/LanvoBex.exe").WaitForExit()
+    End Sub
+
     ''' <summary>Writes a request file the way the point of sale does.</summary>
     Public Sub GravaPedido(ByVal pasta As String, ByVal texto As String)
         tefgp.DirReq.GravaArquivoIntPos001(texto, New DirectoryInfo(pasta))

@@ -33,8 +33,7 @@ Public Class GpuTests
 
     Private Shared Function NovaPasta() As PastaTemporaria
         Dim pasta As New PastaTemporaria("Req", "Resp", "LanvoBex/Req")
-        File.Copy(Path.Combine(PastaProgramas, "rede.sh"), "LanvoBex/LanvoBex.exe")
-        Process.Start("chmod", "+x LanvoBex/LanvoBex.exe").WaitForExit()
+        InstalaRede()
         Return pasta
     End Function
 

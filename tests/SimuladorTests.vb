@@ -14,8 +14,7 @@ Public Class SimuladorTests
             File.Copy(Path.Combine(PastaProgramas, programa), programa)
             If File.Exists(Path.Combine(PastaProgramas, programa & ".config")) Then File.Copy(Path.Combine(PastaProgramas, programa & ".config"), programa & ".config")
         Next
-        File.Copy(Path.Combine(PastaProgramas, "rede.sh"), "LanvoBex/LanvoBex.exe")
-        Process.Start("chmod", "+x LanvoBex/LanvoBex.exe").WaitForExit()
+        InstalaRede()
         ' No screen 1: every request goes to the network at once.
         File.WriteAllText("GPU.ini", "[Configuracoes]" & vbCrLf & "FullTrace=True" & vbCrLf & "Rede1=LANVOBEX,ATIVO,LanvoBex,LanvoBex.exe" & vbCrLf)
         Return pasta
