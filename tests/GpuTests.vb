@@ -11,13 +11,17 @@ Public Class GpuTests
     Public Sub StartsLogsCleansAndAnswers()
         Using pasta As New PastaTemporaria("Req", "Resp", "Log")
             File.WriteAllText("Req/velho.txt", "x")
+            ' Read-only, and hidden as well (its name starts with a dot): it is kept.
+            File.WriteAllText("Req/.guardado", "x")
+            File.SetAttributes("Req/.guardado", FileAttributes.ReadOnly)
             File.WriteAllText("Resp/IntPos.001", "x")
             File.WriteAllText("Log/GPU.Log", "anterior")
             Dim gpu = IniciaPrograma("GPU.EXE", pasta.Info.FullName)
             Try
                 Assert.True(Espera(Function() Le("Log/GPU.Log").Contains("Iniciando")))
                 Assert.Equal("anterior", Le("Log/GPU_Old.Log"))
-                Assert.True(Espera(Function() Directory.GetFiles("Req").Length = 0 AndAlso Not File.Exists("Resp/IntPos.001")))
+                Assert.True(Espera(Function() Not File.Exists("Req/velho.txt") AndAlso Not File.Exists("Resp/IntPos.001")))
+                Assert.True(File.Exists("Req/.guardado"))
 
                 ' The watcher starts with the main form, a moment after the log.
                 Threading.Thread.Sleep(3000)
@@ -29,6 +33,13 @@ Public Class GpuTests
                 If Not gpu.HasExited Then gpu.Kill()
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub CpfAndCnpjWithANonDigitAreInvalid()
+        Assert.True(VELMENIA.comum.ValidaCPF("123.456.789-09"))
+        Assert.False(VELMENIA.comum.ValidaCPF("1234567890A"))
+        Assert.False(VELMENIA.comum.ValidaCNPJ("11222333 00181"))
     End Sub
 
     Private Shared Function NovaPasta() As PastaTemporaria

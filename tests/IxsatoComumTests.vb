@@ -23,7 +23,7 @@ Public Class IxsatoComumTests
         Dim t As New TStrings
         t.Text = "ab=1" & vbCrLf & "cd=x=y" & vbCrLf & "a=curto"
         Assert.Equal("x=y", t.Values("cd"))
-        Assert.Equal("", t.Values("a"))
+        Assert.Equal("curto", t.Values("a"))
         Assert.Equal(1, t.IndexOfName("cd"))
         Assert.Equal("ab", t.Names(0))
         t.Values("ab") = "2"
@@ -49,6 +49,8 @@ Public Class IxsatoComumTests
         Assert.Equal("1", t.Values("raiz/a"))
         Assert.Equal("2", t.Values("raiz/filho/b"))
         Assert.False(t.LoadXMLAttributes("<quebrado"))
+        Assert.True(t.LoadXMLAttributes("<r><c d=""3"">texto<!-- nota --></c></r>"))
+        Assert.Equal("3", t.Values("c/d"))
 
         Using pasta As New PastaTemporaria()
             Dim arquivo = Path.Combine(pasta.Info.FullName, "sub", "config.ini")
@@ -88,6 +90,7 @@ Public Class IxsatoComumTests
         Assert.Equal("codigo", conversao.RetirarComentarios("codigo // nota"))
         Assert.Equal("[1,2]", CopiaDeAte("a[1,2]b", "[", "]", False))
         Assert.Equal("1,2", CopiaDeAte("a[1,2]b", "[", "]", True))
+        Assert.Equal("a]b", CopiaDeAte("a]b", "[", "]", True))
         Assert.Equal("abxyxy", RetornarNoTamanho("ab", 4, "xy"))
     End Sub
 
@@ -138,6 +141,7 @@ Public Class IxsatoComumTests
 
         Dim lista = StrToSortedListStr("2[6];1[4,5];1[5,7]")
         Assert.Equal("1[4,5,7];2[6]", SortedListStrToStr(lista))
+        Assert.Equal("2[6];5[]", SortedListStrToStr(StrToSortedListStr("2[6];5")))
         Assert.Equal("2[3,0]", SortedListIntToStr(StrToSortedListInt("2[3,3,x]")))
         Dim pares = StrToSortedListStr2("b-2;a-1;a-9;c")
         Assert.Equal("a-1;b-2", SortedListStrToStr(pares))
@@ -191,6 +195,9 @@ Public Class IxsatoComumTests
         Assert.Equal(Date.MinValue, RetornarDataSemFusoHorario("2011"))
         Assert.Equal("20110405", GerarDataChave(New Date(2011, 4, 5)))
         Assert.Equal(New Date(2011, 4, 25), GerarDataRetorno("20110425"))
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Assert.Equal(New Date(2011, 4, 25), GerarDataRetorno("20110425"))
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         Assert.EndsWith(";ano;anos", Retornar_Idade("01/01/1990"))
     End Sub
 
@@ -215,13 +222,17 @@ Public Class IxsatoComumTests
         Assert.Equal("OK", Verifica_Caracteres_Invalidos("jose.silva@x"))
         Assert.Equal("O Login contém caracteres inválidos: ' '", Verifica_Caracteres_Invalidos("jose silva"))
         Assert.StartsWith("Login Inválido", Verifica_Caracteres_Invalidos("COM1"))
+        Assert.Equal("O Login contém caracteres inválidos: ' '", Verifica_Caracteres_Invalidos("jo e"))
         Assert.Equal("OK", Verifica_Caracteres_Invalidos_SpaceOK("jose silva"))
+        Assert.Equal("Encontrados caracteres inválidos: '#'", Verifica_Caracteres_Invalidos_SpaceOK("jo#e"))
         Assert.True(Verificar_Caracteres_Invalidos_NomeArquivo("a/b"))
         Assert.True(ValidaCPF("12345678909"))
         Assert.False(ValidaCPF("12345678900"))
         Assert.False(ValidaCPF("123.456.789-09"))
         Assert.True(ValidaCNPJ("11222333000181"))
         Assert.False(ValidaCNPJ("11222333000182"))
+        Assert.False(ValidaCPF("1234567890A"))
+        Assert.False(ValidaCNPJ("11.222.333/000"))
         Dim msg As String = ""
         Assert.True(ValidaCep("12345-678"))
         Assert.False(ValidaCep("1234567", msg))
@@ -286,6 +297,14 @@ Public Class IxsatoComumTests
             arrayLog.Clear()
             Assert.Empty(arrayLog.Extract())
 
+            ' A day's file that could not be opened is tried again at the next write.
+            Dim bloqueado = Directory.CreateDirectory(Path.Combine(pasta.Info.FullName, "x" & Now.ToString("_yyyyMMdd") & ".log"))
+            Dim diario2 As New Log_Gravacao_Continua(Path.Combine(pasta.Info.FullName, "x"))
+            Assert.False(diario2.Gravar("a"))
+            bloqueado.Delete()
+            Assert.True(diario2.Gravar("b"))
+            diario2.CloseFile()
+
             Dim lista As New ListBox
             Dim listaLog As New Log_ListBox(lista)
             listaLog.detalhe(1, "x")
@@ -345,6 +364,7 @@ Public Class IxsatoComumTests
 
         Dim comNamespace As New Campos("<p xmlns=""urn:x""><v>9</v></p>", "urn:x")
         Assert.Equal("9", comNamespace.Value("*[local-name()='v']"))
+        Assert.Equal("9", comNamespace.Value("v"))
     End Sub
 
     <Fact>

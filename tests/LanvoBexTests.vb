@@ -195,7 +195,7 @@ Public Class LanvoBexTests
     <Fact>
     Public Sub RefusedPasswordAsksThePinAgainAndResends()
         Using pasta = NovaPasta()
-            File.WriteAllText("pinpad.txt", "SENHA=1234" & vbLf)
+            File.WriteAllText("pinpad.txt", "")
             Pedido("CRT")
             Dim comm = Telas.FormResultadoComm
             comm.Comando = AutorizadorCA.MontarStringVendaCA("CT?" & Frota, "ABC1234", 12, "12345678909", "9999", 0,
@@ -207,7 +207,12 @@ Public Class LanvoBexTests
             Assert.Contains("009-000 = 68", LanvoBex.My.Comum.IntPos001ARetornar)
 
             comm.ButtonOK.PerformClick()
-            If Telas.FormSolicitarSenhaNovamente.Visible Then Telas.FormSolicitarSenhaNovamente.OK_Button.PerformClick()
+            ' No PIN is typed: the PIN pad times out (30 s) and the PIN can be asked again.
+            Dim deNovo = Telas.FormSolicitarSenhaNovamente
+            If deNovo.Visible AndAlso deNovo.OK_Button.Visible Then deNovo.OK_Button.PerformClick()
+            Assert.True(deNovo.OK_Button.Visible)
+            File.WriteAllText("pinpad.txt", "SENHA=1234" & vbLf)
+            deNovo.OK_Button.PerformClick()
             Assert.Equal("Transação aprovada", comm.LabelTitulo.Text)
             Assert.Contains(",1234,", comm.ComandoExecutado)
             Assert.Contains("009-000 = 0", LanvoBex.My.Comum.IntPos001ARetornar)
@@ -249,6 +254,7 @@ Public Class LanvoBexTests
             Dim vendida = Venda("1234", 3D)
             Dim tela = CType(Pedido("CNC"), FormCancelamento)
             Assert.Same(Telas.FormCancelamento, tela)
+            Invoca(tela, "FormCancelamento_Activated", Nothing, EventArgs.Empty)
             tela.txtNrAutorizacao.Value = vendida.Autorizacao
             tela.txtCpfOperador.Text = "12345678909"
             tela.txtSenha.Text = "1234"
@@ -268,6 +274,8 @@ Public Class LanvoBexTests
             Inicia.Configuracoes.CodigoOpcao1 = 350
             Dim mp = FormResultadoComm.EnviaAoAutorizador(AutorizadorMP.MontaStringVendaMP(12, 4D, Personal, 1, False, 0, 350))
             tela = CType(Pedido("CNC"), FormCancelamento)
+            Invoca(tela, "FormCancelamento_Activated", Nothing, EventArgs.Empty)
+            Assert.True(tela.txtValor.Visible)
             tela.txtNrAutorizacao.Value = mp.Autorizacao
             tela.txtValor.Value = 4D
             tela.txtMotivo.Text = "desistiu"

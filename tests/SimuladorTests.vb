@@ -96,6 +96,11 @@ Public Class SimuladorTests
             Assert.Equal("Time Out !", dialogos.Titulos.Last)
             Assert.Equal("GPU não retornou, provavelmente timeout", simulador.labelMsg.Text)
 
+            ' The network folder is gone, so the sale's request cannot be written: the sale thread says so.
+            RENTETRO_SimuladorPDV.My.Comum.DirInfoRede = New DirectoryInfo("nada")
+            simulador.Button2.PerformClick()
+            Assert.True(Espera(Function() dialogos.Vistos.Contains("nao foi possivel gravar")))
+
             Invoca(simulador, "ButtonCancelamento_Click", Nothing, EventArgs.Empty)
             Assert.Equal("Não preparado", dialogos.Vistos.Last)
             simulador.Button3.PerformClick()

@@ -193,6 +193,12 @@ Public Class TefgpTests
         AutorizadorCA.GetStringFinalizacaoCA("77," & AutorizadorCA.MontaStringFinalizacaoCA("111", "9999"), nr, cpf, senha)
         Assert.Equal({"77", "111", "9999"}, {nr.ToString, cpf, senha})
         Assert.Throws(Of ApplicationException)(Sub() AutorizadorCA.GetStringFinalizacaoCA("77,111", nr, cpf, senha))
+
+        ' A comma typed in the plate or password shifts no field.
+        Assert.Equal("TEFSERVER PDV=12,V=15,Variaveis=""65,CT?123,,ABC1234,1000,111,9999,7,2.0000,1.5000""",
+                     AutorizadorCA.MontarStringVendaCA("CT?123", "ABC,1234", 12, "111", "99,99", 1000, prods))
+        AutorizadorCA.GetStringFinalizacaoCA("77," & AutorizadorCA.MontaStringFinalizacaoCA("111", "99,99"), nr, cpf, senha)
+        Assert.Equal("9999", senha)
     End Sub
 
     <Fact>
@@ -207,6 +213,16 @@ Public Class TefgpTests
         Assert.Equal(12.5D, valor)
         Assert.Equal(2, dep)
         Assert.Throws(Of ApplicationException)(Sub() AutorizadorMP.GetStringFinalizacaoMP("77", nr, valor, dep))
+
+        ' The value keeps its "." on a machine with comma decimals.
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+        Try
+            AutorizadorMP.GetStringFinalizacaoMP("77,12.50,2", nr, valor, dep)
+            Assert.Equal(12.5D, valor)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
     End Sub
 
 End Class

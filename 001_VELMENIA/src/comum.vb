@@ -298,6 +298,8 @@ Public Module comum
         If (cpf.Length <> 11) Then
             Return False
         End If
+        ' Any character that is not a digit left makes it invalid.
+        If Not Long.TryParse(cpf, Globalization.NumberStyles.None, Nothing, 0) Then Return False
 
         Dim digito1 As Integer = calcularDigito(cpf.Substring(0, 9), pesoCPF)
         ' The second digit is computed over the first nine digits followed by the first digit.
@@ -318,6 +320,8 @@ Public Module comum
         If (cnpj.Length <> 14) Then
             Return False
         End If
+        ' Any character that is not a digit left makes it invalid.
+        If Not Long.TryParse(cnpj, Globalization.NumberStyles.None, Nothing, 0) Then Return False
 
         Dim digito1 As Integer = calcularDigito(cnpj.Substring(0, 12), pesoCNPJ)
         Dim digito2 As Integer = calcularDigito(cnpj.Substring(0, 12) & digito1, pesoCNPJ)
@@ -395,6 +399,9 @@ Public Module comum
             Set(ByVal value As String)
                 If s_Lines IsNot Nothing AndAlso Index < s_Lines.Length Then
                     If value.StartsWith(vbLf) Then value = value.Remove(0, 1)
+                    ' The key of the line being overwritten leaves the hashtable with it.
+                    Dim Nome As String = Names(Index)
+                    If Nome <> "" Then Delete_Key(Nome)
                     ' A CR inside the value is replaced by the delimiter so the entry stays on one
                     ' line.
                     s_Lines(Index) = value.Replace(ControlChars.Cr, _Delimitador)
@@ -448,7 +455,7 @@ Public Module comum
             Get
                 Dim Linha As String = Me(Index)
                 Dim Posicao As Integer = Linha.IndexOf("="c)
-                If Posicao > 1 Then
+                If Posicao > 0 Then
                     If Not _RetirarComentarios Or Not EhComentario(Linha) Then
                         Dim Nome As String = Linha.Substring(0, Posicao)
                         Return Nome
@@ -507,9 +514,9 @@ Public Module comum
 
         Private Sub UpdateKeys(ByVal Linha As String)
             Dim Posicao As Integer = Linha.IndexOf("="c)
-            ' Position must exceed 1, so a one-character key such as "x=1" is kept as a line but
-            ' never indexed.
-            If Posicao > 1 Then
+            ' A line with nothing before "=" is kept as a line but never indexed; a one-character
+            ' key such as "x=1" is.
+            If Posicao > 0 Then
                 ' Comment lines (; / ') are indexed unless RetirarComentarios is set.
                 If Not _RetirarComentarios OrElse Not EhComentario(Linha) Then
                     Dim Chave As String = Linha.Substring(0, Posicao)
@@ -540,8 +547,8 @@ Public Module comum
                 End If
             End Get
             Set(ByVal Value As String)
-                key.Replace("="c, ":"c)
-                Value.Replace(ControlChars.Cr, ControlChars.Tab)
+                key = key.Replace("="c, ":"c)
+                Value = Value.Replace(ControlChars.Cr, ControlChars.Tab)
                 If _DiferenciaCase Then
                     items(key) = Value
                 Else

@@ -165,7 +165,7 @@ Public Module CalcData
         Dim ano As String = dataChave.Substring(0, 4)
         Dim mes As String = dataChave.Substring(4, 2)
         Dim dia As String = dataChave.Substring(6, 2)
-        Dim dr As Date = dia & "/" & mes & "/" & ano
+        Dim dr As Date = New Date(ano, mes, dia)
         Return dr
     End Function
     Public Function GerarDataChave(ByVal Data As Date) As String

@@ -15,10 +15,13 @@ End Sub
 
 Public Sub New(ByVal xml_bin As String, ByVal Name_space As String)
     Me.New(xml_bin)
+    ' XPath leaves unprefixed names outside every namespace, so the text is read again without
+    ' namespace processing and unprefixed paths find the elements of Name_space.
+    s_xmldoc.Load(New XmlTextReader(New StringReader(xml_bin)) With {.Namespaces = False, .XmlResolver = Nothing})
     s_Namespace = Name_space
     s_NameSpaceManager = New XmlNamespaceManager(s_xmldoc.NameTable)
-    ' The namespace is registered under the empty prefix and used by every query once this
-    ' constructor runs.
+    ' The namespace is also registered under the empty prefix, and the manager is passed to
+    ' every query once this constructor runs.
     s_NameSpaceManager.AddNamespace(String.Empty, Name_space)
 End Sub
 

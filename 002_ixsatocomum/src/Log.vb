@@ -100,7 +100,11 @@ Public Class Log_Gravacao_Continua
         ' new day.
         If FileName <> NovoFN Then
             FileName = NovoFN
-            If Not OpenFile() Then Return False
+            ' A failed open leaves no file name, so the next write tries again.
+            If Not OpenFile() Then
+                FileName = ""
+                Return False
+            End If
         End If
 
         Try

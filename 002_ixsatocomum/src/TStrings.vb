@@ -22,6 +22,9 @@ Public Class TStrings
         Set(ByVal Value As String)
             If s_Lines Is Nothing OrElse Index >= s_Lines.Length Then Exit Property
             If Value.StartsWith(vbLf) Then Value = Value.Remove(0, 1)
+            ' The key of the line being overwritten leaves items with it.
+            Dim Name As String = Names(Index)
+            If Name <> "" Then Delete_Key(Name)
             s_Lines(Index) = Value.Replace(Chr(13), _Delimitador)
             UpdateKeys(Value)
         End Set
@@ -53,9 +56,9 @@ Public Class TStrings
         Get
             Dim lin As String = Strings(Index)
             Dim pos As Integer = lin.IndexOf("="c)
-            ' Keys need at least two characters before "="; the same rule in UpdateKeys means
-            ' "a=1" never enters items.
-            If pos > 1 AndAlso (Not _RetirarComentarios Or Not EhComentario(lin)) Then
+            ' Keys need at least one character before "="; the same rule in UpdateKeys means
+            ' "=1" never enters items.
+            If pos > 0 AndAlso (Not _RetirarComentarios Or Not EhComentario(lin)) Then
                 Return lin.Substring(0, pos)
             Else
                 Return ""
@@ -115,7 +118,7 @@ Public Class TStrings
 
     Private Sub UpdateKeys(ByVal Linha As String)
         Dim pos As Integer = Linha.IndexOf("="c)
-        If pos > 1 Then
+        If pos > 0 Then
             If Not _RetirarComentarios OrElse Not EhComentario(Linha) Then
                 Dim key As String = Linha.Substring(0, pos)
                 ' The value is everything after the first "=", so "ab=x=y" gives key "ab" and
@@ -145,8 +148,8 @@ Public Class TStrings
             End If
         End Get
         Set(ByVal Value As String)
-            key.Replace("="c, ":"c)
-            Value.Replace(Chr(13), Chr(9))
+            key = key.Replace("="c, ":"c)
+            Value = Value.Replace(Chr(13), Chr(9))
             If _DiferenciaCase Then
                 items.Item(key) = Value
             Else
@@ -309,9 +312,12 @@ Public Class TStrings
             preFixo = preFixo & node.Name & "/"
         End If
 
-        For i = 0 To node.Attributes.Count - 1
-            AddLine(preFixo & node.Attributes(i).Name & "=" & node.Attributes(i).Value)
-        Next
+        ' Text and comment nodes have no attribute collection.
+        If node.Attributes IsNot Nothing Then
+            For i = 0 To node.Attributes.Count - 1
+                AddLine(preFixo & node.Attributes(i).Name & "=" & node.Attributes(i).Value)
+            Next
+        End If
 
         For i = 0 To node.ChildNodes.Count - 1
             LoadXML_Nodes(preFixo, node.ChildNodes(i), True)

@@ -17,21 +17,20 @@ Public Module Validacao
         Dim ch As Char
 
         _c = _str.Length
-        ' A four-character value is checked only against the reserved device names, not character
-        ' by character. An empty string returns "" rather than "OK".
-        Select Case _c
-            Case Is <> 4     ' se login estiver errado
-                For i = 0 To _c - 1
-                    ch = _str.Chars(i)
+        ' Every character is checked, and a four-character value also against the reserved
+        ' device names. An empty string returns "" rather than "OK".
+        For i = 0 To _c - 1
+            ch = _str.Chars(i)
 
-                    ' Char.IsLetterOrDigit also accepts accented and other non-ASCII letters; the
-                    ' first disallowed character is reported.
-                    If Char.IsLetterOrDigit(ch) Or CStr(ch) = "@" Or CStr(ch) = "_" Or CStr(ch) = "-" Or CStr(ch) = "." Then
-                        err = "OK"
-                    Else
-                        Return "O Login contém caracteres inválidos: '" & ch & "'"
-                    End If
-                Next
+            ' Char.IsLetterOrDigit also accepts accented and other non-ASCII letters; the
+            ' first disallowed character is reported.
+            If Char.IsLetterOrDigit(ch) Or CStr(ch) = "@" Or CStr(ch) = "_" Or CStr(ch) = "-" Or CStr(ch) = "." Then
+                err = "OK"
+            Else
+                Return "O Login contém caracteres inválidos: '" & ch & "'"
+            End If
+        Next
+        Select Case _c
             Case 4      ' se login usar as palavras reservadas
                 ' Lower-casing makes "COM1" and "com1" equally rejected.
                 If _str.ToLower = "com1" Then Return "Login Inválido. Este nome é usado pelo sistema operacional"
@@ -59,20 +58,18 @@ Public Module Validacao
         Dim ch As Char
         _c = _str.Length
 
+        For i = 0 To _c - 1
+            ch = _str.Chars(i)
+
+            ' Same rule as Verifica_Caracteres_Invalidos, with space also allowed.
+            If Char.IsLetterOrDigit(ch) Or CStr(ch) = "@" Or CStr(ch) = "_" Or CStr(ch) = "-" Or CStr(ch) = "." Or CStr(ch) = " " Then
+                err = "OK"
+            Else
+                Return "Encontrados caracteres inválidos: '" & ch & "'"
+            End If
+        Next
+
         Select Case _c
-
-            Case Is <> 4     ' se login estiver errado
-                For i = 0 To _c - 1
-                    ch = _str.Chars(i)
-
-                    ' Same rule as Verifica_Caracteres_Invalidos, with space also allowed.
-                    If Char.IsLetterOrDigit(ch) Or CStr(ch) = "@" Or CStr(ch) = "_" Or CStr(ch) = "-" Or CStr(ch) = "." Or CStr(ch) = " " Then
-                        err = "OK"
-                    Else
-                        Return "Encontrados caracteres inválidos: '" & ch & "'"
-                    End If
-                Next
-
             Case 4      ' se login usar as palavras reservadas
                 If _str.ToLower = "com1" Then Return "Nome inválido, este nome é usado pelo sistema operacional"
                 If _str.ToLower = "com2" Then Return "Nome inválido, este nome é usado pelo sistema operacional"
@@ -133,7 +130,7 @@ Public Module Validacao
         Dim digito As Integer = 0
 
         For indice = (str.Length - 1) To 0 Step -1
-            ' str must hold only digits; CInt fails on any other character.
+            ' str holds only digits: isValidCPF and isValidCNPJ reject any other character.
             digito = CInt(str.Substring(indice, 1))
             soma += (digito * peso(peso.Length - str.Length + indice))
         Next indice
@@ -154,6 +151,8 @@ Public Module Validacao
             Return False
         ElseIf cpf.Length <> 11 Then
             Return False
+        ElseIf Not ValidaNumero(cpf) Then
+            Return False
         Else
             digito1 = calcularDigito(cpf.Substring(0, 9), pesoCPF)
             digito2 = calcularDigito(cpf.Substring(0, 9) & CStr(digito1), pesoCPF)
@@ -168,6 +167,8 @@ Public Module Validacao
         If cnpj = "" Then
             Return False
         ElseIf cnpj.Length <> 14 Then
+            Return False
+        ElseIf Not ValidaNumero(cnpj) Then
             Return False
         Else
             digito1 = calcularDigito(cnpj.Substring(0, 12), pesoCNPJ)
@@ -186,7 +187,7 @@ Public Module Validacao
                 msgRetorno = "Erro, o Cep deve ter 8 dígitos"
                 Return False
             End If
-            If Not IsNumeric(vrCEP) Then
+            If Not ValidaNumero(vrCEP) Then
                 msgRetorno = "Erro, o Cep pode ter somente numeros"
                 Return False
             End If

@@ -203,12 +203,13 @@ Public Module conversao
         ' Reverses the entities written by StrToXml, including &nbsp;, which becomes a plain
         ' space.
         If Not strFonte Is Nothing Then
-            strFonte = strFonte.Replace("&amp;", "&")
             strFonte = strFonte.Replace("&lt;", "<")
             strFonte = strFonte.Replace("&gt;", ">")
             strFonte = strFonte.Replace("&quot;", """")
             strFonte = strFonte.Replace("&apos;", "'")
             strFonte = strFonte.Replace("&nbsp;", " ")
+            ' Last, so an escaped "&amp;lt;" comes back as the text "&lt;".
+            strFonte = strFonte.Replace("&amp;", "&")
         End If
         Dim tabela() As String = {"1", "e"}
         Return strFonte
@@ -301,9 +302,9 @@ Public Module conversao
                 Dim matriz() As Char = {"#"c, "%"c, "&"c, ","c, ";"c, "|"c, "["c, "]"c, "("c, ")"c, "{"c, "}"c, "="c, "+"c, "*"c}
                 caracteres = matriz
             End If
-            For i As Integer = 0 To caracteres.Length - 1
-                ' Codes are turned back in the order of the array, so "#35" becomes "#" before
-                ' the other codes are searched for.
+            For i As Integer = caracteres.Length - 1 To 0 Step -1
+                ' Codes are turned back in the reverse order of the array, so "#35" becomes "#"
+                ' only after the other codes are searched for, and "#3537" comes back as "#37".
                 strFonte = strFonte.Replace(RetornarUnicode(caracteres(i)), caracteres(i))
             Next
         End If
@@ -315,7 +316,7 @@ Public Module conversao
     Public Function UnicodeToAscii(ByVal strFonte As String) As String
         If Not strFonte Is Nothing Then
             Dim matriz() As Char = {"#"c, "%"c, "&"c, ","c, ";"c, "|"c, "["c, "]"c, "("c, ")"c, "{"c, "}"c, "="c, "+"c, "*"c}
-            For i As Integer = 0 To matriz.Length - 1
+            For i As Integer = matriz.Length - 1 To 0 Step -1
                 strFonte = strFonte.Replace(RetornarUnicode(matriz(i)), matriz(i))
             Next
         End If
@@ -692,7 +693,7 @@ Public Module conversao
         End If
         ' The closing marker is searched for only after the opening one, so a closing marker
         ' earlier in the text is ignored.
-        indexAte = texto.IndexOf(copiarAte, indexDe)
+        indexAte = If(indexDe = -1, -1, texto.IndexOf(copiarAte, indexDe))
         ' When the closing marker does not follow, the whole text is returned, not an empty
         ' string.
         If (indexDe = -1 OrElse indexAte = -1) Then Return texto
@@ -799,7 +800,8 @@ Public Module conversao
             ' text "1".
             Dim parteInt As String = CopiaDeAte(itemStr, "[", "]", False)
             ' A key that does not parse as an integer becomes 0.
-            Dim key As Integer = StrToIntDef(itemStr.Replace(parteInt, ""), 0)
+            ' An item without brackets is all key, as if it had "[]".
+            Dim key As Integer = StrToIntDef(If(parteInt = "", itemStr, itemStr.Replace(parteInt, "")), 0)
             ' "[]" yields a single empty string.
             Dim parteStr As String() = parteInt.Replace("[", "").Replace("]", "").Split(","c)
 

@@ -219,7 +219,8 @@ Public Module files
         Else
             NomeArquivo = Filename
         End If
-        If UseCache Then
+        ' Only a write that replaces the whole file leaves the cache holding its content.
+        If UseCache AndAlso (fileMode = FileMode.Create OrElse fileMode = FileMode.CreateNew) Then
             WriteCache(NomeArquivo, Bytes)
         Else
             RemoveCache(NomeArquivo)
@@ -239,6 +240,7 @@ Public Module files
             Fs.Write(Bytes, 0, Bytes.Length)
             Return True
         Catch
+            RemoveCache(NomeArquivo)
             Return False
         Finally
             If Not (Fs Is Nothing) Then

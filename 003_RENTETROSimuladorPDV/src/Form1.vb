@@ -66,6 +66,8 @@ Public Class Form1
         ' Runs on its own thread so the wait of up to 240 seconds for the reply does not freeze
         ' the form.
         thCRT = New System.Threading.Thread(AddressOf Comando_CRT)
+        ' A background thread ends with the program when the form is closed during the wait.
+        thCRT.IsBackground = True
         thCRT.Start()
 
     End Sub
@@ -79,8 +81,9 @@ Public Class Form1
         UltimaAutorizacao = ""
 
         ' Pega o valor
-        Dim valor As Decimal = ValorTotal.Value
-        Dim cupom As Integer = CType(DocFiscal.Value, Integer)
+        ' The controls belong to the UI thread, so they are read there.
+        Dim valor As Decimal = CDec(Me.Invoke(New Func(Of Decimal)(Function() ValorTotal.Value)))
+        Dim cupom As Integer = CType(Me.Invoke(New Func(Of Decimal)(Function() DocFiscal.Value)), Integer)
 
         Msg("Selecionando Rede")
         Dim gera As String
@@ -96,9 +99,15 @@ Public Class Form1
              & "999-999 = 0"
 
 
-        If Not EnviaParaGPU(gera, ret) Then
+        ' On this worker thread an exception would end the whole program, so it is shown instead.
+        Try
+            If Not EnviaParaGPU(gera, ret) Then
+                Exit Sub
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
             Exit Sub
-        End If
+        End Try
 
         ' Agora bate continuamente, por ate 4 minutos, para identificar
         ' quando o GPU confirmar uma transacao ...

@@ -57,6 +57,7 @@ Public Module Comum
         Select Case ProtGp.ComandoAExecutar
             Case Comandos.EXT
                 System.Windows.Forms.Application.Exit()
+                FormMenu.EncerrarAoIniciar = True
 
             Case Comandos.ADM
                 IntPos001ARetornar = ProtGp.GeraRetornoAdm(0)
@@ -98,6 +99,7 @@ Public Module Comum
             Case Else
                 Trace.WriteLine("RENTETRO: Erro, comando recebido inválido, arquivo ignorado")
                 System.Windows.Forms.Application.Exit()
+                FormMenu.EncerrarAoIniciar = True
         End Select
         ' EXT, CNF, NCN and unknown commands end up here.
         Return FormMenu

@@ -44,6 +44,9 @@ Public Class FormCancelamento
                 txtMotivo.Visible = True
                 HelpMotivo.Visible = True
 
+                txtValor.Visible = True
+                LabelValor.Visible = True
+
             Case Else
                 LabelCodDep.Visible = False
                 Me.txtCodDep.Visible = False

@@ -69,6 +69,8 @@ Public Class FormSolicitarSenhaNovamente
         ' time.
         Senha = PegaSenha()
         Cancel_Button.Enabled = True
+        ' Shown again whatever the result, so a cancelled or failed PIN entry can be retried.
+        OK_Button.Visible = True
         ' An empty result means cancel, timeout or pinpad failure, and the label set by PegaSenha
         ' already shows which.
         If Senha = "" Then Exit Sub

@@ -34,9 +34,9 @@ Public Class AutorizadorCA
                campo08 &= prod.CodProduto.ToString() & "," & sQtde & "," & sValor
            Next prod
 
-           ' Values are not sanitized, so a comma in the plate, CPF or password would shift every
-           ' later field.
-           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",V=15,Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & campo04 & "," & campo05 & "," & campo06 & "," & campo07 & "," & campo08 & Chr(34)
+           ' Commas and double quotes are taken out of the typed plate, CPF and password, so they
+           ' cannot shift the later fields or close the quoted list.
+           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",V=15,Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & RetiraSeparadores(campo04) & "," & campo05 & "," & RetiraSeparadores(campo06) & "," & RetiraSeparadores(campo07) & "," & campo08 & Chr(34)
 
            Return strMontagem
        End Function
@@ -44,12 +44,17 @@ Public Class AutorizadorCA
        Public Shared Function MontaStringFinalizacaoCA(ByVal cpfMotorista As String, ByVal senha As String) As String
            ' Two fields. With the authorization number in front, they form the three fields
            ' GetStringFinalizacaoCA reads.
-           Return cpfMotorista & "," & senha
+           Return RetiraSeparadores(cpfMotorista) & "," & RetiraSeparadores(senha)
+       End Function
+
+       Private Shared Function RetiraSeparadores(ByVal source As String) As String
+           Return source.Replace(",", "").Replace(Chr(34), "")
        End Function
 
        Public Shared Sub GetStringFinalizacaoCA(ByVal Campo27 As String, ByRef nrAutorizacao As Integer, ByRef cpfMotorista As String, ByRef senha As String)
            Dim args = Campo27.Split(","c)
-           ' A password containing a comma changes the field count and is rejected here.
+           ' MontaStringFinalizacaoCA leaves no comma in the CPF or password, so a valid field has
+           ' exactly three parts.
            If args.Length <> 3 Then
                Throw New ApplicationException("Erro, campo 27 invalido, deveria ter 3 argumentos")
            End If
@@ -71,7 +76,7 @@ Public Class AutorizadorCA
 
            ' The field list is 66, card, empty, CPF, password, product code. There is no plate,
            ' mileage or V= part.
-           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & campo06 & "," & campo07 & "," & campo08 & Chr(34)
+           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & RetiraSeparadores(campo06) & "," & RetiraSeparadores(campo07) & "," & campo08 & Chr(34)
 
            Return strMontagem
        End Function
@@ -82,7 +87,7 @@ Public Class AutorizadorCA
            Dim campo03 = cpfOperador
            Dim campo04 = senhaOperador
 
-           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & campo04 & Chr(34)
+           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & RetiraSeparadores(campo03) & "," & RetiraSeparadores(campo04) & Chr(34)
 
            Return strMontagem
        End Function

@@ -39,9 +39,10 @@ Public Module AutorizadorMP
             Throw New ApplicationException("Erro, campo 27 invalido, deveria ter 3 argumentos")
         End If
 
-        ' These are implicit string conversions, and text that is not numeric throws.
+        ' Text that is not numeric throws. The value is read with "." as the decimal separator,
+        ' as MontaStringFinalizacaoMP writes it, in any culture.
         nrAutorizacao = args(0)
-        valor = args(1)
+        valor = Decimal.Parse(args(1), Globalization.CultureInfo.InvariantCulture)
         dependente = args(2)
     End Sub
 

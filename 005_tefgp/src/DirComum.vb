@@ -49,9 +49,10 @@ Public Module DirComum
            Catch ioex As IOException
                Thread.Sleep(200)
                qte = stream.Read(bufferByte, 0, 8192) 'Tenta novamente após 200ms
+           Finally
+               stream.Close()
            End Try
 
-           stream.Close()
            ' The file is deleted before the size check, so an oversized file is lost and "" is
            ' returned.
            If deletarAposLer Then file.Delete()

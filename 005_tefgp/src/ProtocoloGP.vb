@@ -111,10 +111,10 @@ Partial Public Class ProtocoloGP
      "006,TipoPessoa,CHQ,PAG*", _
      "007,DocPessoa,CHQ,PAG*", _
      "008,DataCheque,,CHQ,PAG*", _
-     "009,StatusTransacao,ADM,CRQ,CRT,PAG,CNC", _
-     "010,NomedaRede,ADM,CRQ,CRT,PAG,CNC", _
-     "011,TipoTrans,ADM,CRQ,CRT,PAG,CNC", _
-     "012,NumeroNSU,ADM*,CRQ*,CRT*,PAG*,CNC*", _
+     "009,StatusTransacao,ADM,CHQ,CRT,PAG,CNC", _
+     "010,NomedaRede,ADM,CHQ,CRT,PAG,CNC", _
+     "011,TipoTrans,ADM,CHQ,CRT,PAG,CNC", _
+     "012,NumeroNSU,ADM*,CHQ*,CRT*,PAG*,CNC*", _
      "013,CodigoTransacao,ADM*,CHQ*,CRT*,PAG*,CNC*", _
      "014,NrLoteTransacao,ADM*,CRT*,PAG*,CNC*", _
      "015,TimeStampHost,ADM*,CHQ*,CRT*,PAG*,CNC*", _
@@ -124,25 +124,25 @@ Partial Public Class ProtocoloGP
      "019,DataVencimentoParcela,CRT*,PAG*", _
      "020,ValorParcela,CRT*,PAG*", _
      "021,NrTransacaoNSUParcela,CRT*,PAG*", _
-     "022,DataComprovante,ADM*,CRQ*,CRT*,PAG*,CNC*", _
-     "023,HoraComprovante,ADM*,CRQ*,CRT*,PAG*,CNC*", _
+     "022,DataComprovante,ADM*,CHQ*,CRT*,PAG*,CNC*", _
+     "023,HoraComprovante,ADM*,CHQ*,CRT*,PAG*,CNC*", _
      "024,DataPreDatado,CRT*", _
      "025,NrTransacaoCancelada,ADM*,CNC", _
      "026,TimeStampTransacaoCancelada,ADM*,CNC", _
      "027,Fiscalizacao,ADM*,CHQ*,CRT*,PAG*,CNC*", _
-     "028,QtdeLinhasComprovante,ADM,CRQ,CRT,PAG,CNC", _
-     "029,LinhasComprovante,ADM*,CRQ*,CRT*,PAG*,CNC*", _
-     "030,TextoEspecialOperador,ADM*,CRQ*,CRT*,PAG*,CNC*", _
-     "031,TextoEspecialCliente,ADM*,CRQ*,CRT*,PAG*,CNC*", _
-     "032,Autenticacao,CRQ*,PAG*", _
-     "033,Banco,ADM*,CRQ*,PAG*,CNC*", _
-     "034,Agencia,ADM*,CRQ*,PAG*,CNC*", _
-     "035,AcenciaDC,ADM*,CRQ*,PAG*,CNC*", _
-     "036,ContaCorrente,ADM*,CRQ*,PAG*,CNC*", _
-     "037,ContaCorrenteDC,ADM*,CRQ*,PAG*,CNC*", _
-     "038,NrCheque,ADM*,CRQ*,PAG*,CNC*", _
-     "039,NrChequeDC,ADM*,CRQ*,PAG*,CNC*", _
-     "040,NomeAdmistradora,ADM*,CRQ*,CRT*,PAG*,CNC*"}
+     "028,QtdeLinhasComprovante,ADM,CHQ,CRT,PAG,CNC", _
+     "029,LinhasComprovante,ADM*,CHQ*,CRT*,PAG*,CNC*", _
+     "030,TextoEspecialOperador,ADM*,CHQ*,CRT*,PAG*,CNC*", _
+     "031,TextoEspecialCliente,ADM*,CHQ*,CRT*,PAG*,CNC*", _
+     "032,Autenticacao,CHQ*,PAG*", _
+     "033,Banco,ADM*,CHQ*,PAG*,CNC*", _
+     "034,Agencia,ADM*,CHQ*,PAG*,CNC*", _
+     "035,AcenciaDC,ADM*,CHQ*,PAG*,CNC*", _
+     "036,ContaCorrente,ADM*,CHQ*,PAG*,CNC*", _
+     "037,ContaCorrenteDC,ADM*,CHQ*,PAG*,CNC*", _
+     "038,NrCheque,ADM*,CHQ*,PAG*,CNC*", _
+     "039,NrChequeDC,ADM*,CHQ*,PAG*,CNC*", _
+     "040,NomeAdmistradora,ADM*,CHQ*,CRT*,PAG*,CNC*"}
 #End Region
 
 #Region "Properties"
@@ -430,7 +430,7 @@ Partial Public Class ProtocoloGP
 
         Dim npos As Integer = Mensagem.IndexOf("/*")
         If npos > 0 Then
-            Mensagem = Mensagem.Substring(0, npos - 1)
+            Mensagem = Mensagem.Substring(0, npos).TrimEnd(vbCr(0), vbLf(0))
         End If
 
         ' Replaced before the loop, so the [010] placeholder always shows this fixed text and

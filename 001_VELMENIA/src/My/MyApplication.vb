@@ -40,9 +40,9 @@ Namespace My
         End Sub
         Private Sub LimpaDiretorio(ByVal dirInf As DirectoryInfo)
             For Each fi As FileInfo In dirInf.GetFiles()
-                If (fi.Attributes <> FileAttributes.Directory) _
-                     And (fi.Attributes <> FileAttributes.System) _
-                     And (fi.Attributes <> FileAttributes.ReadOnly) Then
+                If (fi.Attributes And FileAttributes.Directory) = 0 _
+                     And (fi.Attributes And FileAttributes.System) = 0 _
+                     And (fi.Attributes And FileAttributes.ReadOnly) = 0 Then
                     fi.Delete()
                 End If
             Next
