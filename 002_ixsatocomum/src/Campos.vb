@@ -14,9 +14,9 @@ Public Sub New(ByVal xml_bin As String)
 End Sub
 
 Public Sub New(ByVal xml_bin As String, ByVal Name_space As String)
-    Me.New(xml_bin)
-    ' XPath leaves unprefixed names outside every namespace, so the text is read again without
+    ' XPath leaves unprefixed names outside every namespace, so the text is read without
     ' namespace processing and unprefixed paths find the elements of Name_space.
+    s_xmldoc.XmlResolver = Nothing
     s_xmldoc.Load(New XmlTextReader(New StringReader(xml_bin)) With {.Namespaces = False, .XmlResolver = Nothing})
     s_Namespace = Name_space
     s_NameSpaceManager = New XmlNamespaceManager(s_xmldoc.NameTable)
