@@ -36,9 +36,7 @@ Public Class AutorizadorCA
 
            ' Commas and double quotes are taken out of the typed plate, CPF and password, so they
            ' cannot shift the later fields or close the quoted list.
-           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",V=15,Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & RetiraSeparadores(campo04) & "," & campo05 & "," & RetiraSeparadores(campo06) & "," & RetiraSeparadores(campo07) & "," & campo08 & Chr(34)
-
-           Return strMontagem
+           Return "TEFSERVER PDV=" & CodPrestador & ",V=15,Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & RetiraSeparadores(campo04) & "," & campo05 & "," & RetiraSeparadores(campo06) & "," & RetiraSeparadores(campo07) & "," & campo08 & Chr(34)
        End Function
 
        Public Shared Function MontaStringFinalizacaoCA(ByVal cpfMotorista As String, ByVal senha As String) As String
@@ -76,9 +74,7 @@ Public Class AutorizadorCA
 
            ' The field list is 66, card, empty, CPF, password, product code. There is no plate,
            ' mileage or V= part.
-           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & RetiraSeparadores(campo06) & "," & RetiraSeparadores(campo07) & "," & campo08 & Chr(34)
-
-           Return strMontagem
+           Return "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & campo03 & "," & RetiraSeparadores(campo06) & "," & RetiraSeparadores(campo07) & "," & campo08 & Chr(34)
        End Function
 
        Public Shared Function MontarStringCancelamento(ByVal CodPrestador As Integer, ByVal nrTransacao As Integer, ByVal cpfOperador As String, ByVal senhaOperador As String) As String
@@ -87,9 +83,7 @@ Public Class AutorizadorCA
            Dim campo03 = cpfOperador
            Dim campo04 = senhaOperador
 
-           Dim strMontagem = "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & RetiraSeparadores(campo03) & "," & RetiraSeparadores(campo04) & Chr(34)
-
-           Return strMontagem
+           Return "TEFSERVER PDV=" & CodPrestador & ",Variaveis=" & Chr(34) & campo01 & "," & campo02 & "," & RetiraSeparadores(campo03) & "," & RetiraSeparadores(campo04) & Chr(34)
        End Function
 
 

@@ -86,7 +86,7 @@ Public Class AutorizadorComm
 		Do
 			Try
 				bytesRead = socket.Receive(bytes, bytes.Length, SocketFlags.None)
-				strResposta &= System.Text.Encoding.ASCII.GetString(bytes, 0, bytesRead)
+				strResposta &= ascii.GetString(bytes, 0, bytesRead)
 				If strResposta.EndsWith(vbLf) Then Exit Do
 			Catch ex As SocketException
 				socket.Close(100)

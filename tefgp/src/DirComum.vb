@@ -63,8 +63,7 @@ Public Module DirComum
            End If
 
            ' The system ANSI code page, the same encoding used when these files are written.
-           Dim str As String = System.Text.Encoding.Default.GetString(bufferByte, 0, qte)
-           Return str
+           Return System.Text.Encoding.Default.GetString(bufferByte, 0, qte)
        End Function
 
        Friend Function RetornaDescErro(ByVal erro As Erros) As String

@@ -41,9 +41,7 @@ Public Module DirResp
        ''' <param name="prot">Protocolo a ser retornado com a condição de erro</param>
        ''' <param name="erro">Código do erro a ser retornado</param>
        Public Sub RetornaArquivoIntPos001(ByVal prot As ProtocoloGP, ByVal erro As Erros)
-           Dim desc = RetornaDescErro(erro)
-           Dim str = prot.GeraRetornoErro(erro, desc)
-           RetornaArquivo(str, PathTmp, Path001)
+           RetornaArquivo(prot.GeraRetornoErro(erro, RetornaDescErro(erro)), PathTmp, Path001)
        End Sub
 
 
@@ -67,14 +65,12 @@ Public Module DirResp
        End Function
 
        Public Function DeletaIntPos001(ByVal dirInfoRede As DirectoryInfo) As Boolean
-           Dim PathReq001 = Path.Combine(dirInfoRede.FullName, Path001)
-           Return DeletaArquivo(dirInfoRede, PathReq001)
+           Return DeletaArquivo(dirInfoRede, Path.Combine(dirInfoRede.FullName, Path001))
        End Function
 
 
        Public Function DeletaIntPosSts(ByVal dirInfoRede As DirectoryInfo) As Boolean
-           Dim PathReq001 = Path.Combine(dirInfoRede.FullName, PathSts)
-           Return DeletaArquivo(dirInfoRede, PathReq001)
+           Return DeletaArquivo(dirInfoRede, Path.Combine(dirInfoRede.FullName, PathSts))
        End Function
 
        ''' <summary>
@@ -106,8 +102,7 @@ Public Module DirResp
                If file.Exists Then
                    ' The file is deleted as it is read. An empty or oversized file also returns
                    ' "", so that cannot be told apart from a timeout.
-                   Dim retorno = LeArquivo(file, True)
-                   Return retorno
+                   Return LeArquivo(file, True)
                End If
 
                Thread.Sleep(200)

@@ -367,7 +367,7 @@ Partial Public Class ProtocoloGP
         ByVal NumeroNSUHost As Integer, _
         ByVal DataHoraHost As Date, _
         ByVal DataHoraLocal As Date, _
-        ByVal DataHoraTansacaoOuNothing As Date, _
+        ByVal DataHoraTransacaoOuNothing As Date, _
         ByVal Finalizacao As String, _
         ByVal TextoAoOperadorOuNothing As String, _
         ByVal TextoAoClienteOuNothing As String, _
@@ -408,9 +408,9 @@ Partial Public Class ProtocoloGP
         FCampos(16) = DataHoraLocal.ToString("ddMMHHmmss")
         ' #00:00:00# equals a default Date, so passing Nothing skips fields 22 and 23. Any other
         ' date is written, including midnight of a real day.
-        If DataHoraTansacaoOuNothing <> #00:00:00# Then       ' Se não for null ou nothing, nada
-            FCampos(22) = DataHoraTansacaoOuNothing.ToString("ddMMyyyy")
-            FCampos(23) = DataHoraTansacaoOuNothing.ToString("HHmmss")
+        If DataHoraTransacaoOuNothing <> #00:00:00# Then       ' Se não for null ou nothing, nada
+            FCampos(22) = DataHoraTransacaoOuNothing.ToString("ddMMyyyy")
+            FCampos(23) = DataHoraTransacaoOuNothing.ToString("HHmmss")
         End If
 
         ' In VB an empty string compares equal to Nothing, so "" also leaves fields 30 and 31 as
@@ -547,18 +547,16 @@ Partial Public Class ProtocoloGP
         Retorno.FCampos(2) = FCampos(2)
         Retorno.FCampos(10) = FCampos(10)
         Retorno.FCampos(12) = FCampos(12)
-        retorno.FCampos(27) = FCampos(27)
+        Retorno.FCampos(27) = FCampos(27)
 
-        Return retorno
+        Return Retorno
     End Function
 
     ' Retorna a primeira e ultima linhas com
     ' a informacao de que esta sendo executado
     Public Function GeraRetornoSendoExecutado() As String
-        Dim Retorno As String
         ' Built directly, without the table check. Nothing fields concatenate as empty values.
-        Retorno = "000-000 = " + FCampos(0) + vbCrLf + "001-000 = " + FCampos(1) + vbCrLf + "999-999 = 0"
-        Return Retorno
+        Return "000-000 = " + FCampos(0) + vbCrLf + "001-000 = " + FCampos(1) + vbCrLf + "999-999 = 0"
     End Function
 
 #End Region
