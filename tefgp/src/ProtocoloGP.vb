@@ -1,5 +1,3 @@
-Imports DirComum
-
 Partial Public Class ProtocoloGP
 
 #Region "exception and enuns"
