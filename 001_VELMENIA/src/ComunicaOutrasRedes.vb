@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports System.IO
-Imports tefgp.PP.C33
 ''' <summary>
 ''' Forwards terminal requests to other networks. Each leg runs on its own thread: it writes
 ''' IntPos001 into the network folder, starts the network program and returns its reply files.
@@ -11,10 +10,10 @@ Module ComunicaOutrasRedes
     ''' Nothing starts when no executable is resolved.
     ''' </summary>
     Private Sub IniciaRedeOuGP(ByVal nrRede As Integer, ByVal dirInfoRede As DirectoryInfo)
-        Dim fi As String = RetornaNomeProgramaAIniciar(nrRede, dirInfoRede)
-        If fi <> "" Then
-            If Configuracoes.FullTrace Then Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Iniciando Programa " & fi)
-            Dim pStart As New ProcessStartInfo(fi)
+        Dim programa As String = RetornaNomeProgramaAIniciar(nrRede, dirInfoRede)
+        If programa <> "" Then
+            If Configuracoes.FullTrace Then Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Iniciando Programa " & programa)
+            Dim pStart As New ProcessStartInfo(programa)
             pStart.WorkingDirectory = dirInfoRede.FullName
             Process.Start(pStart)
         End If
@@ -41,7 +40,7 @@ Module ComunicaOutrasRedes
         Dim redeFName As String = Configuracoes.RedeFnPath(nrRede)
         If redeFName <> "" Then
 
-            Dim fiInfo As FileInfo = New FileInfo(dirInfoRede.FullName & "/" & Configuracoes.RedeFnPath(nrRede))
+            Dim fiInfo As FileInfo = New FileInfo(dirInfoRede.FullName & "/" & redeFName)
             If (Not fiInfo.Exists) Or (fiInfo.Extension.ToLower <> ".exe") Then
                 Trace.Write("Executavel nao existe: " & fiInfo.FullName)
                 MsgBox("Erro, executável não encontrado")
@@ -89,10 +88,10 @@ Module ComunicaOutrasRedes
         Dim paraEnvioIntData As String = par.linhas
         Dim prot As tefgp.ProtocoloGP = par.prot
 
-        Dim aux As System.IO.DirectoryInfo = GetDirInfoRede(nrRede)
+        Dim dirInfoRede As System.IO.DirectoryInfo = GetDirInfoRede(nrRede)
         ' With no lines, the program is only started. No file is written and no reply is awaited.
         If paraEnvioIntData = "" Then
-            IniciaRedeOuGP(nrRede, aux)
+            IniciaRedeOuGP(nrRede, dirInfoRede)
             Exit Sub
         End If
 
@@ -103,8 +102,8 @@ Module ComunicaOutrasRedes
 
         ' The file is written before the program starts, so it is present when the program
         ' launches.
-        EnviaArquivoARede(sEnviar, aux)
-        IniciaRedeOuGP(nrRede, aux)
+        EnviaArquivoARede(sEnviar, dirInfoRede)
+        IniciaRedeOuGP(nrRede, dirInfoRede)
         Dim esperarIntPos001 As Boolean = True
 
         If (prot.ComandoAExecutar = tefgp.ProtocoloGP.Comandos.CRT) _
@@ -112,15 +111,15 @@ Module ComunicaOutrasRedes
             esperarIntPos001 = True
         End If
 
-        Dim nmArqEsperado As String = EsperaRetornoDaRede(aux, True, esperarIntPos001)
+        Dim resposta As String = EsperaRetornoDaRede(dirInfoRede, True, esperarIntPos001)
         If esperarIntPos001 Then
             ' On an empty reply, a generated error is returned so the terminal still gets an
             ' answer.
-            If nmArqEsperado = "" Then
-                nmArqEsperado = prot.GeraRetornoErro(tefgp.DirComum.Erros.TimeOutRede)
+            If resposta = "" Then
+                resposta = prot.GeraRetornoErro(tefgp.DirComum.Erros.TimeOutRede)
             End If
-            If Configuracoes.FullTrace Then Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Retornando Perna2 para PDV:" & nmArqEsperado.Replace(vbCrLf, "."))
-            tefgp.DirResp.RetornaArquivoIntPos001(nmArqEsperado)
+            If Configuracoes.FullTrace Then Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Retornando Perna2 para PDV:" & resposta.Replace(vbCrLf, "."))
+            tefgp.DirResp.RetornaArquivoIntPos001(resposta)
         End If
 
     End Sub
@@ -149,11 +148,11 @@ Module ComunicaOutrasRedes
 
         End If
 
-        Dim aux As System.IO.DirectoryInfo = GetDirInfoRede(nrRede)
-        EnviaArquivoARede(linhas, aux)
-        IniciaRedeOuGP(nrRede, aux)
+        Dim dirInfoRede As System.IO.DirectoryInfo = GetDirInfoRede(nrRede)
+        EnviaArquivoARede(linhas, dirInfoRede)
+        IniciaRedeOuGP(nrRede, dirInfoRede)
         ' Only the status file is awaited. An empty result returns nothing to the terminal.
-        Dim sRet As String = EsperaRetornoDaRede(aux, True, False)
+        Dim sRet As String = EsperaRetornoDaRede(dirInfoRede, True, False)
         If sRet <> "" Then
             If Configuracoes.FullTrace Then Trace.WriteLine(Now.ToString("dd/MM/yyyy HH:mm:ss") & " Retornando IntPosSts apos Perna3:" & sRet.Replace(vbCrLf, "."))
             tefgp.DirResp.RetornaArquivoIntPosSts(sRet)

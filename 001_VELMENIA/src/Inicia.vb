@@ -1,5 +1,4 @@
 Imports tefgp
-Imports tefgp.PP.C33
 Public Module Inicia
     ''' <summary>
     ''' Single settings instance, shared by the forwarding threads.

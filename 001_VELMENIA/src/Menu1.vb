@@ -203,7 +203,7 @@ Public Class Menu1
 
         ComunicaOutrasRedes.EnviaERetornaPerna1_B(nrRede, EmProcessamento_Linhas, EmProcessamento_Prot)
         ' This must run after the send, because it clears the values passed to it.
-        EncerraEcolhaDaRede()
+        EncerraEscolhaDaRede()
 
         IniciaTela(1, MudarTela.nada)
         UsuarioPodeVisualizarEstaTela = True
@@ -291,10 +291,10 @@ Public Class Menu1
         ' This does nothing when no transaction is pending, so every close path can call it.
         If EmProcessamento_Prot Is Nothing Then Exit Sub
         DirResp.RetornaArquivoIntPos001(EmProcessamento_Prot, DirComum.Erros.CanceladoPeloUsuario)
-        EncerraEcolhaDaRede()
+        EncerraEscolhaDaRede()
     End Sub
 
-    Friend Sub EncerraEcolhaDaRede()
+    Friend Sub EncerraEscolhaDaRede()
         UltimoProcessamento_Prot = EmProcessamento_Prot
         EmProcessamento_Linhas = ""
         EmProcessamento_Prot = Nothing

@@ -28,19 +28,16 @@ Public Module comum
     Public Function ConvertDecimal4Casas(ByVal valor As Decimal) As Decimal
         ' Truncates toward zero instead of rounding: 1.23456 gives 1.2345 and -1.23456 gives
         ' -1.2345.
-        Dim Stmp As Decimal = (Decimal.Truncate((valor * CDec(10000)))) * CDec(0.0001)
-        Return Stmp
+        Return Decimal.Truncate(valor * 10000D) * 0.0001D
     End Function
 
     Public Function ConvertDecimal3Casas(ByVal valor As Decimal) As Decimal
-        Dim Stmp As Decimal = (Decimal.Truncate((valor * CDec(1000)))) * CDec(0.001)
-        Return Stmp
+        Return Decimal.Truncate(valor * 1000D) * 0.001D
     End Function
 
     Public Function ConvertDecimal2Casas(ByVal valor As Decimal) As Decimal
         ' 2.999 gives 2.99, not 3.00.
-        Dim Stmp As Decimal = (Decimal.Truncate((valor * CDec(100)))) * CDec(0.01)
-        Return Stmp
+        Return Decimal.Truncate(valor * 100D) * 0.01D
     End Function
 
     Public Function StrToIntDef(ByVal str As String, ByVal Default_Value As Integer) As Integer
@@ -102,7 +99,7 @@ Public Module comum
             fs = New FileStream(caminho, FileMode.Open, FileAccess.Read)
             Dim tamanho As Long = fs.Length
             ' The byte array is indexed by Int32, so files of 2 GB or more are refused.
-            If tamanho >= 2147483647 Then
+            If tamanho >= Integer.MaxValue Then
                 Return False
             End If
             ' For an empty file this makes a zero-length array, and the read of 0 bytes still
@@ -457,8 +454,7 @@ Public Module comum
                 Dim Posicao As Integer = Linha.IndexOf("="c)
                 If Posicao > 0 Then
                     If Not _RetirarComentarios Or Not EhComentario(Linha) Then
-                        Dim Nome As String = Linha.Substring(0, Posicao)
-                        Return Nome
+                        Return Linha.Substring(0, Posicao)
                     End If
                 End If
                 Return ""

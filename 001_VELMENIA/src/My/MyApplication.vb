@@ -54,9 +54,7 @@ Namespace My
         ''' running instance (AfterMainFormCloses).
         ''' </summary>
         Private Sub MyApplication_StartupNextInstance(sender As System.Object, e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
-            Dim x As MsgBoxResult
-
-            x = MsgBox("Programa GPU já estava iniciado ")
+            MsgBox("Programa GPU já estava iniciado ")
             If (My.Application.MainForm Is Nothing) = False Then
                 My.Application.MainForm.Close()
             End If
