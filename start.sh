@@ -20,7 +20,7 @@ copia() { # bin folder, destination: the .ini files are not overwritten, they ke
     case "$f" in *.ini) cp -n "$f" "$2/" ;; *) cp -r "$f" "$2/" ;; esac
   done
 }
-copia 001_VELMENIA/src/bin/Release run
+copia VELMENIA/src/bin/Release run
 copia 003_RENTETROSimuladorPDV/src/bin/Release run
 copia 004_LanvoBex/src/bin/Release run/LanvoBex
 gcc -shared -fPIC -o run/LanvoBex/libppsetis.so stubs/ppsetis/ppsetis.c
