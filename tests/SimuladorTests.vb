@@ -64,14 +64,14 @@ Public Class SimuladorTests
                 Assert.Equal("GPU Ativo", dialogos.Vistos.Last)
 
                 simulador.ValorTotal.Value = 9.99D
-                simulador.Button2.PerformClick()
+                simulador.ButtonCRT.PerformClick()
                 Assert.True(Espera(Function() simulador.labelMsg.Text = "Transacao negada", 20))
                 Assert.Equal({"Mensagem Ao Operador", "Negado !"}, dialogos.Titulos.Skip(dialogos.Titulos.Count - 2))
                 Assert.Equal("RESPOSTA DA REDE", dialogos.Vistos(dialogos.Vistos.Count - 2))
                 Assert.False(simulador.ButtonConfirmacao.Enabled)
 
                 simulador.ValorTotal.Value = 10.5D
-                simulador.Button2.PerformClick()
+                simulador.ButtonCRT.PerformClick()
                 Assert.True(Espera(Function() simulador.ButtonConfirmacao.Enabled, 20))
                 Assert.Equal("Autorizado !", dialogos.Titulos.Last)
 
@@ -98,12 +98,12 @@ Public Class SimuladorTests
 
             ' The network folder is gone, so the sale's request cannot be written: the sale thread says so.
             RENTETRO_SimuladorPDV.My.Comum.DirInfoRede = New DirectoryInfo("nada")
-            simulador.Button2.PerformClick()
+            simulador.ButtonCRT.PerformClick()
             Assert.True(Espera(Function() dialogos.Vistos.Contains("nao foi possivel gravar")))
 
             Invoca(simulador, "ButtonCancelamento_Click", Nothing, EventArgs.Empty)
             Assert.Equal("Não preparado", dialogos.Vistos.Last)
-            simulador.Button3.PerformClick()
+            simulador.ButtonSobre.PerformClick()
             Assert.Equal("About RENTETROSimuladorPDV", dialogos.Vistos.Last)
         End Using
     End Sub

@@ -22,9 +22,9 @@ Partial Class Form1
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.ButtonATV = New System.Windows.Forms.Button
         Me.labelMsg = New System.Windows.Forms.Label
-        Me.Button2 = New System.Windows.Forms.Button
+        Me.ButtonCRT = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
         Me.ValorTotal = New System.Windows.Forms.NumericUpDown
         Me.Label2 = New System.Windows.Forms.Label
@@ -33,19 +33,19 @@ Partial Class Form1
         Me.ButtonNaoConfirmacao = New System.Windows.Forms.Button
         Me.ButtonCancelamento = New System.Windows.Forms.Button
         Me.ButtonAdm = New System.Windows.Forms.Button
-        Me.Button3 = New System.Windows.Forms.Button
+        Me.ButtonSobre = New System.Windows.Forms.Button
         CType(Me.ValorTotal, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.DocFiscal, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'Button1
+        'ButtonATV
         '
-        Me.Button1.Location = New System.Drawing.Point(15, 304)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(235, 23)
-        Me.Button1.TabIndex = 0
-        Me.Button1.Text = "Simular ATV - Verificar se esta ativo"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.ButtonATV.Location = New System.Drawing.Point(15, 304)
+        Me.ButtonATV.Name = "ButtonATV"
+        Me.ButtonATV.Size = New System.Drawing.Size(235, 23)
+        Me.ButtonATV.TabIndex = 0
+        Me.ButtonATV.Text = "Simular ATV - Verificar se esta ativo"
+        Me.ButtonATV.UseVisualStyleBackColor = True
         '
         'labelMsg
         '
@@ -57,14 +57,14 @@ Partial Class Form1
         Me.labelMsg.TabIndex = 1
         Me.labelMsg.Text = "Msg"
         '
-        'Button2
+        'ButtonCRT
         '
-        Me.Button2.Location = New System.Drawing.Point(15, 43)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(235, 23)
-        Me.Button2.TabIndex = 2
-        Me.Button2.Text = "Simular CRT - Compra via cartão"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.ButtonCRT.Location = New System.Drawing.Point(15, 43)
+        Me.ButtonCRT.Name = "ButtonCRT"
+        Me.ButtonCRT.Size = New System.Drawing.Size(235, 23)
+        Me.ButtonCRT.TabIndex = 2
+        Me.ButtonCRT.Text = "Simular CRT - Compra via cartão"
+        Me.ButtonCRT.UseVisualStyleBackColor = True
         '
         'Label1
         '
@@ -146,21 +146,21 @@ Partial Class Form1
         Me.ButtonAdm.Text = "Simular Administrativo"
         Me.ButtonAdm.UseVisualStyleBackColor = True
         '
-        'Button3
+        'ButtonSobre
         '
-        Me.Button3.Location = New System.Drawing.Point(15, 362)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(235, 23)
-        Me.Button3.TabIndex = 12
-        Me.Button3.Text = "Sobre este programa"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.ButtonSobre.Location = New System.Drawing.Point(15, 362)
+        Me.ButtonSobre.Name = "ButtonSobre"
+        Me.ButtonSobre.Size = New System.Drawing.Size(235, 23)
+        Me.ButtonSobre.TabIndex = 12
+        Me.ButtonSobre.Text = "Sobre este programa"
+        Me.ButtonSobre.UseVisualStyleBackColor = True
         '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(380, 435)
-        Me.Controls.Add(Me.Button3)
+        Me.Controls.Add(Me.ButtonSobre)
         Me.Controls.Add(Me.ButtonAdm)
         Me.Controls.Add(Me.ButtonCancelamento)
         Me.Controls.Add(Me.ButtonNaoConfirmacao)
@@ -169,9 +169,9 @@ Partial Class Form1
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.ValorTotal)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.ButtonCRT)
         Me.Controls.Add(Me.labelMsg)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.ButtonATV)
         Me.Name = "Form1"
         Me.Text = "Simulador / Test de VELMENIA"
         CType(Me.ValorTotal, System.ComponentModel.ISupportInitialize).EndInit()
@@ -180,9 +180,9 @@ Partial Class Form1
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ButtonATV As System.Windows.Forms.Button
     Friend WithEvents labelMsg As System.Windows.Forms.Label
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents ButtonCRT As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents ValorTotal As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label2 As System.Windows.Forms.Label
@@ -191,6 +191,6 @@ Partial Class Form1
     Friend WithEvents ButtonNaoConfirmacao As System.Windows.Forms.Button
     Friend WithEvents ButtonCancelamento As System.Windows.Forms.Button
     Friend WithEvents ButtonAdm As System.Windows.Forms.Button
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents ButtonSobre As System.Windows.Forms.Button
 
 End Class
