@@ -21,7 +21,7 @@ copia() { # bin folder, destination: the .ini files are not overwritten, they ke
   done
 }
 copia VELMENIA/src/bin/Release run
-copia 003_RENTETROSimuladorPDV/src/bin/Release run
+copia RENTETROSimuladorPDV/src/bin/Release run
 copia 004_LanvoBex/src/bin/Release run/LanvoBex
 gcc -shared -fPIC -o run/LanvoBex/libppsetis.so stubs/ppsetis/ppsetis.c
 export MONO_IOMAP=all MONO_MANAGED_WATCHER=1
