@@ -40,7 +40,6 @@ Public Module Comum
         LinhasReq = Txt 'copia
         FormMenu.Visible = False
         Dim ProtGp As New ProtocoloGP
-        ProtGp = New ProtocoloGP
         Try
             ProtGp.Text(ProtocoloGP.tipoConsistencia.Nenhum) = Txt 'Faz a leitura setando o tipo do comando
         Catch ex As ProtocoloGP.ProtocoloGpException

@@ -3,7 +3,7 @@ Imports tefgp
 Public Class FormCancelamento
 
 
-    Private Sub FormComprasFrotas_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormCancelamento_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim p_Tamanho As Single = Inicia.Configuracoes.TamanhoFonte
         Me.Font = New Font(Me.Font.FontFamily, p_Tamanho, Me.Font.Style, Me.Font.Unit, Me.Font.GdiCharSet, Me.Font.GdiVerticalFont)
     End Sub

@@ -45,11 +45,11 @@ Public Class FormComprasComReceita
     Private Sub EnviaComandoCompra()
         Dim numcartao As String
         Dim valorcompra As Decimal
-        Dim MontaStringFinalizacaoMP As String
-        Dim MontaStringVendaMP As String
+        Dim comandoFinalizacao As String
+        Dim comando As String
         Dim QtdParcelas As Integer
-        Dim ComReceita2 As Boolean
-        Dim CodDep2 As Integer
+        Dim temReceita As Boolean
+        Dim dependente As Integer
         Dim CodOpc As Integer
         Dim CodNaRede As Integer
 
@@ -83,13 +83,13 @@ Public Class FormComprasComReceita
         ' Instalments range from 1 to 20. The dependent code ranges from 0 to 20, where 0 means
         ' the cardholder.
         QtdParcelas = CInt(NumParcelas.Value)
-        ComReceita2 = ComReceita.Checked
-        CodDep2 = CInt(CodDep.Value)
+        temReceita = ComReceita.Checked
+        dependente = CInt(CodDep.Value)
         CodOpc = Configuracoes.CodigoOpcao1
-        MontaStringFinalizacaoMP = AutorizadorMP.MontaStringFinalizacaoMP(valorcompra, CodDep2)
-        MontaStringVendaMP = AutorizadorMP.MontaStringVendaMP(CodNaRede, valorcompra, numcartao, QtdParcelas, ComReceita2, CodDep2, CodOpc)
+        comandoFinalizacao = AutorizadorMP.MontaStringFinalizacaoMP(valorcompra, dependente)
+        comando = AutorizadorMP.MontaStringVendaMP(CodNaRede, valorcompra, numcartao, QtdParcelas, temReceita, dependente, CodOpc)
 
-        EnviaComando(MontaStringVendaMP, MontaStringFinalizacaoMP)
+        EnviaComando(comando, comandoFinalizacao)
     End Sub
 
     Private Function PegaNumCartao(ByVal ValorCompra As Decimal) As String
@@ -102,9 +102,9 @@ Public Class FormComprasComReceita
             Application.DoEvents()
 
             Dim resultado As PINPAD.ErroPINPAD
-            Dim NumCartao2 As String = ""
+            Dim trilha2 As String = ""
             Dim Senha As String = ""
-            resultado = PINPAD.SolicitaCartaoEOuSenha(NumCartao2, Senha, True, False, ValorCompra)
+            resultado = PINPAD.SolicitaCartaoEOuSenha(trilha2, Senha, True, False, ValorCompra)
             Select Case resultado
                 Case PINPAD.ErroPINPAD.ErroCanceladoOuTimeOut
                     LabelErro.Text = "Erro, veja mensagem no PINPAD"
@@ -115,7 +115,7 @@ Public Class FormComprasComReceita
                 Case PINPAD.ErroPINPAD.Ok
                     ' The "CT" prefix marks a card read on the PINPAD. Typed cards get "CT?"
                     ' instead.
-                    PegaNumCartao = "CT" & NumCartao2
+                    PegaNumCartao = "CT" & trilha2
             End Select
             ' Any PINPAD result not listed above also ends here with an empty number, and the
             ' screen shows no message.

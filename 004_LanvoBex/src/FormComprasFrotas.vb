@@ -19,8 +19,8 @@ Public Class FormComprasFrotas
     Private Sub FormComprasFrotas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' CInt rounds the configured size to a whole number first, using banker's rounding, so
         ' 10.5 becomes 10.
-        Dim TAM001 As Single = CInt(Inicia.Configuracoes.TamanhoFonte)
-        Me.Font = New Font(Font.FontFamily, TAM001, Font.Style, Font.Unit, Font.GdiCharSet, Font.GdiVerticalFont)
+        Dim tamanhoFonte As Single = CInt(Inicia.Configuracoes.TamanhoFonte)
+        Me.Font = New Font(Font.FontFamily, tamanhoFonte, Font.Style, Font.Unit, Font.GdiCharSet, Font.GdiVerticalFont)
 
         ' A non-empty IntPos001ARetornar means the screen runs for a pending REQ. Cancel then
         ' exits the application instead of going back to the menu.

@@ -4,12 +4,12 @@ Public Class FormConsultaSaldo
     ''' Runs on every activation, not just load, so the fields match the settings each time the form
     ''' reappears.
     ''' </summary>
-    Private Sub FormConsultaFrotas_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub FormConsultaSaldo_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ShowModoComOuSemCartao()
         ShowModo230ouElse()
     End Sub
 
-    Private Sub FormComprasFrotas_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormConsultaSaldo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sz As Single
         sz = Inicia.Configuracoes.TamanhoFonte
         Me.Font = New System.Drawing.Font( _
@@ -42,7 +42,7 @@ Public Class FormConsultaSaldo
     ''' <summary>
     ''' Ends the application because navigating away only hides this form.
     ''' </summary>
-    Private Sub FormComprasFrotas_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FormConsultaSaldo_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         System.Windows.Forms.Application.Exit()
     End Sub
 
@@ -79,14 +79,14 @@ Public Class FormConsultaSaldo
         Dim codnarede As Integer = Inicia.Configuracoes.CodigoNaRede
         Dim codopcao1 As Integer = Inicia.Configuracoes.CodigoOpcao1
 
-        Dim nsu As String = ""
+        Dim login As String = ""
         Dim comandoFinalizacao As String = ""
 
         Transacao = tefgp.AutorizadorMP.MontaStringSaldoMP( _
         codnarede, _
         codopcao1, _
         cartao, _
-        nsu)
+        login)
 
         EnviaComando(Transacao, comandoFinalizacao)
 
@@ -109,11 +109,11 @@ Public Class FormConsultaSaldo
         If (cartao.Length < 1) Then Return
 
         Dim codnarede As Integer = Inicia.Configuracoes.CodigoNaRede
-        Dim nsu As String = ""
-        Dim autorizacao As String = ""
+        Dim cpfMotorista As String = ""
+        Dim senha As String = ""
         Dim comandoFinalizacao As String = ""
 
-        Transacao = tefgp.AutorizadorCA.MontarStringConsultaSaldoCA(cartao, codnarede, nsu, autorizacao, ComprasNaRede)
+        Transacao = tefgp.AutorizadorCA.MontarStringConsultaSaldoCA(cartao, codnarede, cpfMotorista, senha, ComprasNaRede)
         EnviaComando(Transacao, comandoFinalizacao)
 
     End Sub

@@ -15,7 +15,7 @@ Public Class FormSolicitarSenhaNovamente
     End Sub
 
 
-    Private Sub FormCadastroSenhaRENTETRO_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FormSolicitarSenhaNovamente_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim tamanhoFonte As Single = Inicia.Configuracoes.TamanhoFonte
         '------- Modificando o tamanho da Fonte de todos os labels do form -----
         Me.Font = New Font(Me.Font.FontFamily, tamanhoFonte, Me.Font.Style, Me.Font.Unit, Me.Font.GdiCharSet, Me.Font.GdiVerticalFont)
@@ -28,7 +28,7 @@ Public Class FormSolicitarSenhaNovamente
     ''' <summary>
     ''' Capture starts as soon as the form is entered, without waiting for the OK button.
     ''' </summary>
-    Private Sub FormCadastroSenhaRENTETRO_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
+    Private Sub FormSolicitarSenhaNovamente_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
         '------- Ja começa solicitando a Senha no PINPAD -------
         SolicitaSenhaNovamente()
     End Sub
@@ -120,10 +120,10 @@ Public Class FormSolicitarSenhaNovamente
         Dim ErroPINPAD As PINPAD.ErroPINPAD
         Dim protocoloGP As New tefgp.ProtocoloGP
         ' This argument is ByRef and receives track 2. With LerCartao False it is only cleared.
-        Dim senha64DigMinimo As String = "1234567812345678"
+        Dim trilha2 As String = "1234567812345678"
         Dim valorTransacao As Decimal = protocoloGP.ValorTotal
 
-        ErroPINPAD = PINPAD.SolicitaCartaoEOuSenha(senha64DigMinimo, Senha, False, True, valorTransacao)
+        ErroPINPAD = PINPAD.SolicitaCartaoEOuSenha(trilha2, Senha, False, True, valorTransacao)
 
         Select Case ErroPINPAD
             Case PINPAD.ErroPINPAD.ErroCanceladoOuTimeOut

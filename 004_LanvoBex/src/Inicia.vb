@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' the purchase screen.
 ''' </summary>
 Public Module Inicia
-    ''' <summary>Congfiguration object</summary>
+    ''' <summary>Configuration object</summary>
     Public Configuracoes As New C_Configuracoes
 
     ''' <summary>Font sizes</summary>

@@ -4,14 +4,14 @@ Namespace My
 Partial Friend Class MyApplication
 
     Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
-        Dim p As New System.IO.DirectoryInfo("Log")
-        If Not p.Exists Then p.Create()
+        Dim dirLog As New System.IO.DirectoryInfo("Log")
+        If Not dirLog.Exists Then dirLog.Create()
         ' The old log is deleted first because MoveTo fails when the target already exists. Only
         ' one previous run is kept.
-        Dim f2 As New System.IO.FileInfo("Log/LanvoBex_Old.Log")
-        If f2.Exists Then f2.Delete()
-        f2 = New System.IO.FileInfo("Log/LanvoBex.Log")
-        If f2.Exists Then f2.MoveTo("Log/LanvoBex_Old.Log")
+        Dim arquivoLog As New System.IO.FileInfo(My.Comum.FnLogOld)
+        If arquivoLog.Exists Then arquivoLog.Delete()
+        arquivoLog = New System.IO.FileInfo(My.Comum.FnLog)
+        If arquivoLog.Exists Then arquivoLog.MoveTo(My.Comum.FnLogOld)
         ' The listener is opened after the rename, so it never holds the file being moved.
         My.Comum.IniciaTrace()
         Trace.WriteLine("Iniciando " & Now.ToString("dd/MM/yyyy HH:mm:ss"))
