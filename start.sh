@@ -22,7 +22,7 @@ copia() { # bin folder, destination: the .ini files are not overwritten, they ke
 }
 copia VELMENIA/src/bin/Release run
 copia RENTETROSimuladorPDV/src/bin/Release run
-copia 004_LanvoBex/src/bin/Release run/LanvoBex
+copia LanvoBex/src/bin/Release run/LanvoBex
 gcc -shared -fPIC -o run/LanvoBex/libppsetis.so stubs/ppsetis/ppsetis.c
 export MONO_IOMAP=all MONO_MANAGED_WATCHER=1
 if [ "${1:-}" != autorizador ] && ! (echo >/dev/tcp/127.0.0.1/7001) 2>/dev/null; then
