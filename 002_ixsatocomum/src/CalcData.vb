@@ -99,15 +99,11 @@ Public Module CalcData
     End Function
 
     Public Function Get_New_Format_Date(ByVal dt As String) As Date
-        Dim dData As Date
-        Dim Atual As New CultureInfo("pt-BR")
+        Dim ptBR As New CultureInfo("pt-BR")
 
-        dData = Nothing
         ' Parsing uses the pt-BR format, so "05/04/2011" is 5 April. Text that cannot be parsed
         ' throws a FormatException.
-        dData = Date.Parse(dt, Atual.DateTimeFormat)
-
-        Return dData
+        Return Date.Parse(dt, ptBR.DateTimeFormat)
     End Function
     '====================================================================================================
     ' Retorna a próxima data válida, somando meses (mesesASomar) a uma dada data (dataOriginal).
@@ -165,8 +161,7 @@ Public Module CalcData
         Dim ano As String = dataChave.Substring(0, 4)
         Dim mes As String = dataChave.Substring(4, 2)
         Dim dia As String = dataChave.Substring(6, 2)
-        Dim dr As Date = New Date(ano, mes, dia)
-        Return dr
+        Return New Date(ano, mes, dia)
     End Function
     Public Function GerarDataChave(ByVal Data As Date) As String
         Return Format(Data, "yyyyMMdd")
@@ -195,15 +190,11 @@ Public Module CalcData
         Dim Idade_Ajuste As Integer
         Dim Idade_Str As String
 
-        Dim DataHoje As New Date
+        Dim DataNasc As Date = Retornar_New_Format_Date(Data_Nascimento)
 
-        DataHoje = Nothing
-        ' DataHoje holds the birth date here, not today's date.
-        DataHoje = Retornar_New_Format_Date(Data_Nascimento)
-
-        dDia = DataHoje.Day
-        dMes = DataHoje.Month
-        dAno = DataHoje.Year
+        dDia = DataNasc.Day
+        dMes = DataNasc.Month
+        dAno = DataNasc.Year
 
         hDia = Now.Day
         hMes = Now.Month
@@ -256,13 +247,9 @@ Public Module CalcData
     ''' <param name="dt">data no formato de saida</param>
     '''<returns>data no formato de entrada</returns> 
     Public Function Retornar_New_Format_Date(ByVal dt As String) As Date
-        Dim dData As Date
-        Dim Atual As New CultureInfo("pt-BR")
+        Dim ptBR As New CultureInfo("pt-BR")
 
-        dData = Nothing
-        dData = Date.Parse(dt, Atual.DateTimeFormat)
-
-        Return dData
+        Return Date.Parse(dt, ptBR.DateTimeFormat)
     End Function
 
 #End Region

@@ -175,7 +175,6 @@ Public Module Calculos
 
         ' CDec throws if Compute yields a non-numeric result; invalid syntax throws from Compute.
         Dim total As Decimal = CDec(dt.Compute(expressao, ""))
-        dt = Nothing
 
         Select Case tipoArredondamento
             Case TiposArredodamento.ArredodamentoSemCasasDecimais

@@ -21,7 +21,6 @@ Public Module Compactacao
         ' Close must come before ToArray so the gzip trailer is written to ms.
         gz.Close()
 
-        ReDim bytData(CInt(ms.Length) - 1)
         bytData = ms.ToArray()
         ms.Close()
 

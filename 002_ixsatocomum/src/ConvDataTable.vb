@@ -11,8 +11,7 @@ Public Module ConvDataTable
             Else
                 T = Values(i)
             End If
-            Dim V As String = Values(i)
-            dt.AddTextValueRow(V, T)
+            dt.AddTextValueRow(Values(i), T)
         Next
         Return dt
     End Function

@@ -64,23 +64,23 @@ Public Class Log_Gravacao_Continua
 
     Private Function OpenFile() As Boolean
         Dim arqNorm As String = FileName.Replace("/", "\")
-        Dim PD As String
+        Dim caminho As String
         ' Paths starting with ".\" are taken from the application base directory; other relative
         ' paths use the current directory.
         If arqNorm.StartsWith(".\") Then
-            PD = AppDomain.CurrentDomain.BaseDirectory & arqNorm.Substring(2)
+            caminho = AppDomain.CurrentDomain.BaseDirectory & arqNorm.Substring(2)
         Else
-            PD = arqNorm
+            caminho = arqNorm
         End If
 
         Try
-            Dim FI As New FileInfo(PD) : Dim di As New IO.DirectoryInfo(FI.DirectoryName)
+            Dim FI As New FileInfo(caminho) : Dim di As New IO.DirectoryInfo(FI.DirectoryName)
             If Not di.Exists Then di.Create()
             ' The previous day's stream is closed before the new file is opened.
             If St IsNot Nothing Then St.Close()
             ' OpenOrCreate keeps existing content, and Gravar seeks to the end, so each run
             ' appends.
-            St = New FileStream(PD, FileMode.OpenOrCreate)
+            St = New FileStream(caminho, FileMode.OpenOrCreate)
             Return True
         Catch
             Return False

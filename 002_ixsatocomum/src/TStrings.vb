@@ -96,7 +96,7 @@ Public Class TStrings
         Get
             Dim hashEnum As IDictionaryEnumerator
             Dim ret As String = ""
-            Dim Dell As String = "!"
+            Dim Separador As String = "!"
             hashEnum = items.GetEnumerator()
 
             Do While hashEnum.MoveNext()
@@ -107,7 +107,7 @@ Public Class TStrings
                     If ret = "" Then
                         ret = keyName & "=" & CStr(hashEnum.Value)
                     Else
-                        ret = ret & Dell & keyName & "=" & CStr(hashEnum.Value)
+                        ret = ret & Separador & keyName & "=" & CStr(hashEnum.Value)
                     End If
                 End If
             Loop

@@ -230,12 +230,12 @@ Public Module Validacao
             Return defaultPesqVazio
         End If
         ' Items are not trimmed, so "1, 2" holds " 2", which does not match "2".
-        Dim vermissi() As String = permitidas.Trim.Split(CChar(","))
-        Dim vpesquis() As String = pesq.Trim.Split(CChar(","))
+        Dim vPermitidas() As String = permitidas.Trim.Split(CChar(","))
+        Dim vPesquisa() As String = pesq.Trim.Split(CChar(","))
         ' BinarySearch needs the sorted array and uses the same default comparer as Sort.
-        System.Array.Sort(vermissi)
-        For i As Integer = 0 To vpesquis.Length - 1
-            If (vpesquis(i) <> "") And (System.Array.BinarySearch(vermissi, vpesquis(i)) >= 0) Then
+        System.Array.Sort(vPermitidas)
+        For i As Integer = 0 To vPesquisa.Length - 1
+            If (vPesquisa(i) <> "") And (System.Array.BinarySearch(vPermitidas, vPesquisa(i)) >= 0) Then
                 Return True
             End If
         Next

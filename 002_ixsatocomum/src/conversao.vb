@@ -550,48 +550,34 @@ Public Module conversao
 #Region " Conversões Decimal 2,3,4,6 casas "
     '###############################################################################################
     Public Function ConvertDecimal6Casas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
         ' This truncates toward zero and does not round. 1.23456789 becomes 1.234567, and
         ' -1.2345679 becomes -1.234567. Multiplying a value near the Decimal limit raises
         ' OverflowException.
-        novo_valor = Decimal.Truncate(valor * 1000000) * CDec(0.000001)
-        Return novo_valor
+        Return Decimal.Truncate(valor * 1000000) * 0.000001D
     End Function
 
     Public Function ConvertDecimal4Casas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
-        novo_valor = Decimal.Truncate(valor * 10000) * CDec(0.0001)
-        Return novo_valor
+        Return Decimal.Truncate(valor * 10000) * 0.0001D
     End Function
     Public Function ConvertDecimal3Casas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
-        novo_valor = Decimal.Truncate(valor * 1000) * CDec(0.001)
-        Return novo_valor
+        Return Decimal.Truncate(valor * 1000) * 0.001D
     End Function
     Public Function ConvertDecimal2Casas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
         ' Truncates to two places: 2.999 becomes 2.99, and -2.999 becomes -2.99.
-        novo_valor = Decimal.Truncate(valor * 100) * CDec(0.01)
-        Return novo_valor
+        Return Decimal.Truncate(valor * 100) * 0.01D
     End Function
     '###############################################################################################
     Public Function ArredondarDecimalSemCasas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
         ' Decimal.Round rounds midpoints to the even neighbour. 2.5 becomes 2 and 3.5 becomes
         ' 4.
-        novo_valor = Decimal.Round(valor)
-        Return novo_valor
+        Return Decimal.Round(valor)
     End Function
     Public Function ArredondarDecimal2Casas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
         ' Rounds midpoints to even: 1.005 gives 1.00, and 1.015 gives 1.02.
-        novo_valor = Decimal.Round(valor, 2)
-        Return novo_valor
+        Return Decimal.Round(valor, 2)
     End Function
     Public Function ArredondarDecimal3Casas(ByVal valor As Decimal) As Decimal
-        Dim novo_valor As Decimal
-        novo_valor = Decimal.Round(valor, 3)
-        Return novo_valor
+        Return Decimal.Round(valor, 3)
     End Function
 #End Region
 

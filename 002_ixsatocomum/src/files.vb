@@ -301,14 +301,14 @@ Public Module files
     Public Function VerificarSeDiretorioExiste(ByVal path As String, ByVal criarSeNaoExistir As Boolean) As Boolean
         ' True when the directory already existed or was just created; False only when it is
         ' missing and creation was not requested.
-        Dim fileexist As Boolean = My.Computer.FileSystem.DirectoryExists(path)
-        If fileexist = False Then
+        Dim diretorioExiste As Boolean = My.Computer.FileSystem.DirectoryExists(path)
+        If diretorioExiste = False Then
             If criarSeNaoExistir = True Then
                 My.Computer.FileSystem.CreateDirectory(path)
-                fileexist = True
+                diretorioExiste = True
             End If
         End If
-        Return fileexist
+        Return diretorioExiste
     End Function
 #End Region
 

@@ -135,23 +135,23 @@ Public Module str
     ''' Remove as letras de uma string, deixando só os números
     ''' </summary>
     Public Function RetirarLetras(ByVal texto As String) As String
-        Dim x As String = ""
-        Dim x1 As String
+        Dim resultado As String = ""
+        Dim caractere As String
 
-        Dim str As Integer
+        Dim i As Integer
         ' texto must not be Nothing; it is trimmed before the scan.
         texto = texto.Trim
         If texto = "" Then
             Return ""
         End If
 
-        For str = 0 To texto.Length - 1
-            x1 = Convert.ToString(texto(str))
-            If IsNumeric(x1) Then
-                x = x & x1
+        For i = 0 To texto.Length - 1
+            caractere = Convert.ToString(texto(i))
+            If IsNumeric(caractere) Then
+                resultado = resultado & caractere
             End If
         Next
-        Return x
+        Return resultado
     End Function
 
     ''' <summary>
