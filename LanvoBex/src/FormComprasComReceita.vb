@@ -4,7 +4,7 @@ Public Class FormComprasComReceita
     Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim TamFonte As Single
 
-        TamFonte = CInt(Configuracoes.TamanhoFonte)
+        TamFonte = Configuracoes.TamanhoFonte
         Me.Font = New System.Drawing.Font(Me.Font.FontFamily, TamFonte, Me.Font.Style, Me.Font.Unit, Me.Font.GdiCharSet, Me.Font.GdiVerticalFont)
 
         'configurar botões para o fluxo

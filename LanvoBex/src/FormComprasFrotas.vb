@@ -17,9 +17,7 @@ Public Class FormComprasFrotas
     End Sub
 
     Private Sub FormComprasFrotas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' CInt rounds the configured size to a whole number first, using banker's rounding, so
-        ' 10.5 becomes 10.
-        Dim tamanhoFonte As Single = CInt(Inicia.Configuracoes.TamanhoFonte)
+        Dim tamanhoFonte As Single = Inicia.Configuracoes.TamanhoFonte
         Me.Font = New Font(Font.FontFamily, tamanhoFonte, Font.Style, Font.Unit, Font.GdiCharSet, Font.GdiVerticalFont)
 
         ' A non-empty IntPos001ARetornar means the screen runs for a pending REQ. Cancel then
@@ -27,9 +25,9 @@ Public Class FormComprasFrotas
         If (My.Comum.IntPos001ARetornar = "") = False Then
             Me.ButtonMenuPrincipal.Text = "&9 - Cancelar"
             ' aqui devemos pegar o total do Req Gerado.
-            Dim P As New tefgp.ProtocoloGP
-            P.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum) = My.Comum.LinhasReq
-            Me.LabelValorTotal.Text = "Valor Total = " & P.ValorTotal.ToString("C")
+            Dim prot As New tefgp.ProtocoloGP
+            prot.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum) = My.Comum.LinhasReq
+            Me.LabelValorTotal.Text = "Valor Total = " & prot.ValorTotal.ToString("C")
         Else
             Me.LabelValorTotal.Text = ""
         End If
@@ -139,8 +137,8 @@ Public Class FormComprasFrotas
         Dim QtdeProdutos As Integer = Me.ProdutosBindingSource.Count - 1
         ' A single row missing Codigo, Qtde or ValorTotal aborts the whole send, not just that
         ' row.
-        For P As Integer = 0 To QtdeProdutos
-            Dim drv As DataRowView = CType(Me.ProdutosBindingSource.Item(P), DataRowView)
+        For i As Integer = 0 To QtdeProdutos
+            Dim drv As DataRowView = CType(Me.ProdutosBindingSource.Item(i), DataRowView)
             Dim dr As DSProdutos.ProdutosRow = CType(drv.Row, DSProdutos.ProdutosRow)
 
             ' se Codigo, Qtde e ValorTotal nao está nulos então pode processar
@@ -170,11 +168,11 @@ Public Class FormComprasFrotas
 
         ' se Veio REQ Multiplo, faz a checagem do valor total da CA contra o valor total dos produtos
         If My.Comum.LinhasReq <> "" Then
-            Dim P As New tefgp.ProtocoloGP
-            P.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum) = My.Comum.LinhasReq
+            Dim prot As New tefgp.ProtocoloGP
+            prot.Text(tefgp.ProtocoloGP.tipoConsistencia.Nenhum) = My.Comum.LinhasReq
             ' The products must add up exactly to the REQ total. For example, 100.00 against 99.99
             ' blocks the send.
-            If (P Is Nothing) = False AndAlso P.ValorTotal <> VendaProdutoTotal Then
+            If (prot Is Nothing) = False AndAlso prot.ValorTotal <> VendaProdutoTotal Then
                 MsgBox("Por favor, Preencha os produtos com o valor total da Nota Fiscal. Valor Preenchido = " & VendaProdutoTotal.ToString("C"))
                 Exit Sub
             End If
@@ -259,10 +257,10 @@ Public Class FormComprasFrotas
     End Sub
 
     Private Sub ButtonPINPAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonPINPAD.Click
-        ' No REQ text is set on this P, so its ValorTotal does not come from My.Comum.LinhasReq.
-        Dim P As New tefgp.ProtocoloGP
+        ' No REQ text is set on this prot, so its ValorTotal does not come from My.Comum.LinhasReq.
+        Dim prot As New tefgp.ProtocoloGP
         ' por enquanto, ate o momento tem somente uma linha de REQ.
-        Dim valorCompra As Decimal = P.ValorTotal
+        Dim valorCompra As Decimal = prot.ValorTotal
 
         ' The button is hidden while the PINPAD call runs. Application.DoEvents inside
         ' PegaNumCartao still processes clicks, so it could otherwise be pressed again.
@@ -343,10 +341,10 @@ Public Class FormComprasFrotas
         Dim SenhaOriginal As String = ""
 
         ' Efetua a compra
-        Dim P As New tefgp.ProtocoloGP
+        Dim prot As New tefgp.ProtocoloGP
 
         ' por enquanto, ate o momento tem somente uma linha de REQ.
-        Dim ValorCompra As Decimal = P.ValorTotal
+        Dim ValorCompra As Decimal = prot.ValorTotal
         Dim NumCartao As String = "1234567812345678"
 
         ' mando a SENHA, não pego trilha 2, mas pode ficar, pois eh até bom para comprovar 

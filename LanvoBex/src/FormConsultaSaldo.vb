@@ -19,8 +19,8 @@ Public Class FormConsultaSaldo
 
         If (My.Comum.IntPos001ARetornar <> "") Then
             ButtonMenuPrincipal.Text = "&9 - Cancelar"
-            Dim P001 As New tefgp.ProtocoloGP
-            P001.Text(tefgp.ProtocoloGP.tipoConsistencia.ArquivoReq) = My.Comum.LinhasReq
+            Dim prot As New tefgp.ProtocoloGP
+            prot.Text(tefgp.ProtocoloGP.tipoConsistencia.ArquivoReq) = My.Comum.LinhasReq
         End If
 
         TextDig.Text = ""
