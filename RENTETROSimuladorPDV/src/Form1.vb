@@ -13,7 +13,7 @@ Public Class Form1
         labelMsg.Text = "Programa Inicializado"
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonATV.Click
+    Private Sub ButtonATV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonATV.Click
         Comando_ATV()
     End Sub
 
@@ -61,7 +61,7 @@ Public Class Form1
         Me.Invoke(myMensagem, New Object() {mensagem})
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCRT.Click
+    Private Sub ButtonCRT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCRT.Click
         Dim thCRT As System.Threading.Thread
         ' Runs on its own thread so the wait of up to 240 seconds for the reply does not freeze
         ' the form.
@@ -244,7 +244,7 @@ Public Class Form1
         Return True
     End Function
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSobre.Click
+    Private Sub ButtonSobre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSobre.Click
         AboutBox1.ShowDialog()
     End Sub
 
